@@ -166,7 +166,7 @@ Partial Public Class Form1
                     readvalue = readvalue / 10
                 End If
                 If (readvalue > Appsetting.VALUE_MAX(datatype)) Or (readvalue < Appsetting.VALUE_MIN(datatype)) Then
-                    MessageBox.Show(My.Resources.comm_failure_num & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500) & " Read=" & readvalue & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(My.Resources.comm_failure_num & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500 + 1000) & " Read=" & readvalue & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
 
@@ -174,7 +174,7 @@ Partial Public Class Form1
                 ' The grid value is compared with the decoded readback, so a value that does not
                 ' survive the ×2 or ×10 rounding fails here.
                 If Convert.ToSingle(decdata) <> readvalue Then
-                    MessageBox.Show(My.Resources.data_verify_error & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500) & " Data=" & decdata & " Read=" & readvalue, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(My.Resources.data_verify_error & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500 + 1000) & " Data=" & decdata & " Read=" & readvalue, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
             Next
@@ -250,13 +250,13 @@ Partial Public Class Form1
                     readvalue = readvalue / 10
                 End If
                 If (readvalue > Appsetting.VALUE_MAX(datatype)) Or (readvalue < Appsetting.VALUE_MIN(datatype)) Then
-                    MessageBox.Show(My.Resources.comm_failure_num & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500) & " Read=" & readvalue & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(My.Resources.comm_failure_num & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500 + 1000) & " Read=" & readvalue & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
 
                 decdata = adjtableform.DataGridViewUserControl1.Item(i, 20 - j).Value
                 If decdata <> readvalue Then
-                    MessageBox.Show(My.Resources.data_verify_error & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500) & " Data=" & decdata & " Read=" & readvalue, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(My.Resources.data_verify_error & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500 + 1000) & " Data=" & decdata & " Read=" & readvalue, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
             Next

@@ -332,7 +332,7 @@ Ret1:
         Return Color.FromArgb(alpha, C_RED, C_GREEN, C_BLUE)
     End Function
 
-    Private Sub AccelPumpToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AccelPumpToolStripMenuItem.Click
+    Private Sub AccelPumpToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AccelPumpToolStripMenuItem.Click, AccelPumpToolStripButton.Click
         If AccelPumpToolStripMenuItem.Checked = True Then
             ' A checked item closes and disposes the form, closing accelpumpmenuform first when
             ' present. An unchecked item creates a new form.
@@ -350,7 +350,7 @@ Ret1:
         End If
     End Sub
 
-    Private Sub LayoutResetToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub LayoutResetToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LayoutResetToolStripMenuItem.Click
         ' Forms are reinitialised first, then each form that exists is moved and resized to its
         ' stored layout values.
         adjform_init() '各フォームを表示し直す処理
@@ -405,7 +405,7 @@ Ret1:
         End Select
     End Sub
 
-    Private Sub FuelAdjMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FuelAdjMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FuelAdjMAPToolStripMenuItem.Click, SubToolStripButton.Click
         ' Clicking the map type already shown does nothing.
         If FuelAdjMAPToolStripMenuItem.Checked = True Then
             Return
@@ -430,7 +430,7 @@ Ret1:
         End If
     End Sub
 
-    Private Sub FuelInjectionMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub FuelInjectionMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FuelInjectionMAPToolStripMenuItem.Click, FullToolStripButton.Click
         If FuelInjectionMAPToolStripMenuItem.Checked = True Then
             Return
         Else
@@ -450,7 +450,7 @@ Ret1:
         End If
     End Sub
 
-    Private Sub IgnitionMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub IgnitionMAPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IgnitionMAPToolStripMenuItem.Click, IgnitionToolStripButton.Click
         If IgnitionMAPToolStripMenuItem.Checked = True Then
             Return
         Else
@@ -471,7 +471,7 @@ Ret1:
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim i As Integer
 
         If ConnectToolStripMenuItem.Checked = True And commUse = False Then
@@ -545,7 +545,7 @@ Ret1:
 
     End Sub
 
-    Private Sub TestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TestToolStripMenuItem.Click
         ' Connects first when needed; the dialog is not shown if the connection still fails.
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
@@ -558,7 +558,7 @@ Ret1:
         f10.Dispose()
     End Sub
 
-    Private Sub PasswordToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PasswordToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasswordToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then '通信開始できなかった場合
@@ -570,7 +570,7 @@ Ret1:
         f12.Dispose()
     End Sub
 
-    Private Sub ReplacerSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ReplacerSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReplacerSettingToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then '通信開始できなかった場合
@@ -587,7 +587,7 @@ Ret1:
         End If
     End Sub
 
-    Private Sub MonitorToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MonitorToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MonitorToolStripButton.Click
         Dim i As Integer, j As Integer
         If MonitorToolStripButton.Checked = True Then
             For i = 0 To 28
@@ -623,7 +623,7 @@ Ret1:
         End If
     End Sub
 
-    Private Sub LoopbackSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub LoopbackSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoopbackSettingToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then '通信開始できなかった場合

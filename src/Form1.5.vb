@@ -15,7 +15,7 @@ Partial Public Class Form1
 #Region " Fields "
 #End Region
 
-    Private Sub ExportCSVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExportCSVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportCSVToolStripMenuItem.Click
 
         Dim frm As New SaveFileDialog
         Dim dr As DialogResult
