@@ -536,7 +536,7 @@ Ret1:
                     nowAccelPump = Convert.ToInt32(status_split(13), 16)
                     If nowAccelPump < 0 Then nowAccelPump = 0
                     If nowAccelPump > 65535 Then nowAccelPump = 65535
-
+                    monitor_add()
                 End If
             End If
         Else
