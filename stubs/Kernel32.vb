@@ -1,9 +1,4 @@
 ' Stand-in for the kernel32 serial calls on Linux/Mono (a pty opened as a FileStream); not the real Win32 API.
-Imports System
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports System.Threading
 Module Kernel32
     Structure DCB
         Public DCBlength, BaudRate, fBitFields As Integer
@@ -26,7 +21,7 @@ Module Kernel32
     End Structure
     Private Declare Function poll Lib "libc" (ByRef fds As PollFd, nfds As IntPtr, timeout As Integer) As Integer
     Private Class Port
-        Public S As FileStream, Q As New Queue(Of Byte), T As COMMTIMEOUTS, D As DCB, Closed As Boolean
+        Public S As IO.FileStream, Q As New Queue(Of Byte), T As COMMTIMEOUTS, D As DCB, Closed As Boolean
         Sub Reader()
             Dim b(255) As Byte, n As Integer, f As New PollFd With {.fd = S.SafeFileHandle.DangerousGetHandle().ToInt32(), .events = 1}
             Try
@@ -53,7 +48,7 @@ Module Kernel32
     Function CreateFile(lpFileName As String, dwDesiredAccess As Integer, dwShareMode As Integer, lpSecurityAttributes As IntPtr, dwCreationDisposition As Integer, dwFlagsAndAttributes As Integer, hTemplateFile As IntPtr) As Integer
         Dim p As New Port, h = 1
         Try
-            p.S = New FileStream(lpFileName, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
+            p.S = New IO.FileStream(lpFileName, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, 1)
         Catch
             Return -1
         End Try
@@ -61,7 +56,7 @@ Module Kernel32
             While Ports.ContainsKey(h) : h += 1 : End While
             Ports(h) = p
         End SyncLock
-        Call New Thread(AddressOf p.Reader) With {.IsBackground = True}.Start()
+        Call New Threading.Thread(AddressOf p.Reader) With {.IsBackground = True}.Start()
         Return h
     End Function
 
@@ -103,13 +98,13 @@ Module Kernel32
         Return True
     End Function
 
-    Function ReadFile(hFile As Integer, <Out()> lpBuffer() As Byte, nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, lpOverlapped As IntPtr) As Boolean
+    Function ReadFile(hFile As Integer, <Runtime.InteropServices.Out()> lpBuffer() As Byte, nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, lpOverlapped As IntPtr) As Boolean
         Dim p = G(hFile) : lpNumberOfBytesRead = 0
         If p Is Nothing Then Return False
         Dim n = Math.Min(nNumberOfBytesToRead, lpBuffer.Length), sw = Diagnostics.Stopwatch.StartNew()
         Dim ms As Long = p.T.ReadTotalTimeoutConstant + CLng(p.T.ReadTotalTimeoutMultiplier) * nNumberOfBytesToRead
         While p.Q.Count < n AndAlso sw.ElapsedMilliseconds < ms
-            Thread.Sleep(1)
+            Threading.Thread.Sleep(1)
         End While
         SyncLock p.Q
             While lpNumberOfBytesRead < n AndAlso p.Q.Count > 0

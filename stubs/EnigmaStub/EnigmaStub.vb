@@ -1,6 +1,4 @@
 ' Stand-in for the ENIGMA device (protocol of DESIGN.md on raw stdin/stdout); not the real firmware.
-Imports System
-Imports System.Text
 Module EnigmaStub
     Dim Mem(65535) As Byte, Buf(2047) As Byte
     Dim Lens As New Collections.Generic.Dictionary(Of Char, Integer) From {{"s"c, 3}, {"r"c, 8}, {"i"c, 9}, {"b"c, 41}, {"w"c, 8}}
