@@ -1,4 +1,4 @@
-Imports System.Runtime.InteropServices
+' Win32 serial declarations used by Form1; compiled on Windows only (stubs/Kernel32.vb stands in elsewhere).
 Module Win32Comm
     Structure DCB
         Public DCBlength, BaudRate, fBitFields As Integer
@@ -22,6 +22,6 @@ Module Win32Comm
     Declare Function SetCommTimeouts Lib "kernel32" (hFile As Integer, ByRef lpCommTimeouts As COMMTIMEOUTS) As Boolean
     Declare Function PurgeComm Lib "kernel32" (hFile As Integer, dwFlags As Integer) As Boolean
     Declare Function WriteFile Lib "kernel32" Alias "WriteFile" (hFile As Integer, lpBuffer As String, nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, lpOverlapped As IntPtr) As Boolean
-    Declare Function ReadFile Lib "kernel32" (hFile As Integer, <Out()> lpBuffer() As Byte, nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, lpOverlapped As IntPtr) As Boolean
+    Declare Function ReadFile Lib "kernel32" (hFile As Integer, <Runtime.InteropServices.Out()> lpBuffer() As Byte, nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, lpOverlapped As IntPtr) As Boolean
     Declare Function ClearCommError Lib "kernel32" (hFile As Integer, ByRef lpErrors As Integer, ByRef lpStat As COMSTAT) As Boolean
 End Module
