@@ -44,18 +44,23 @@ Public Module Ui
                     action()
                 Catch ex As Exception
                     err = ex
+                Finally
+                    DropMain()
                 End Try
             End Sub, MethodInvoker))
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
 
     Private Sub NewMain()
-        If Main.ConnectToolStripMenuItem.Checked Then Main.Disconnect()
-        PrivaVia.My.MyProject.Forms.Form1 = Nothing
         handlers.Clear()
         Messages.Clear()
         Main.Show()
         Pump(100)
+    End Sub
+
+    Private Sub DropMain()
+        If Main.ConnectToolStripMenuItem.Checked Then Main.Disconnect()
+        PrivaVia.My.MyProject.Forms.Form1 = Nothing
     End Sub
 
     Private Sub Poll(ByVal sender As Object, ByVal e As EventArgs)
