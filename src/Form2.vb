@@ -1,5 +1,113 @@
-'PLACEHOLDER: replaced by the form's real code.
 Public Class Form2
     Inherits System.Windows.Forms.Form
-    Friend WithEvents DataGridViewUserControl1 As New DataGridView
+
+    Friend WithEvents DataGridViewUserControl1 As DataGridView
+    Private oldValue As Object
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.DataGridViewUserControl1 = New DataGridView
+        CType(Me.DataGridViewUserControl1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'DataGridViewUserControl1
+        '
+        Me.DataGridViewUserControl1.AllowUserToAddRows = False
+        Me.DataGridViewUserControl1.AllowUserToDeleteRows = False
+        Me.DataGridViewUserControl1.AllowUserToResizeRows = False
+        Me.DataGridViewUserControl1.Dock = DockStyle.Fill
+        Me.DataGridViewUserControl1.Name = "DataGridViewUserControl1"
+        Me.DataGridViewUserControl1.RowHeadersWidth = 56
+        Me.DataGridViewUserControl1.DefaultCellStyle.Format = "0.0"
+        Me.DataGridViewUserControl1.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        For i As Integer = 0 To 28
+            Dim column As New DataGridViewTextBoxColumn
+            column.HeaderText = (1000 + i * 500).ToString()
+            column.ValueType = GetType(String)
+            column.Width = 46
+            column.SortMode = DataGridViewColumnSortMode.NotSortable
+            Me.DataGridViewUserControl1.Columns.Add(column)
+        Next
+        Me.DataGridViewUserControl1.RowCount = 21
+        For r As Integer = 0 To 20
+            Me.DataGridViewUserControl1.Rows(r).HeaderCell.Value = (100 - r * 5) & "%"
+        Next
+        '
+        'Form2
+        '
+        Me.ClientSize = New Size(760, 480)
+        Me.Controls.Add(Me.DataGridViewUserControl1)
+        Me.Name = "Form2"
+        Me.StartPosition = FormStartPosition.Manual
+        Me.Text = "Map"
+        CType(Me.DataGridViewUserControl1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+    End Sub
+
+    Private Sub DataGridViewUserControl1_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles DataGridViewUserControl1.CellBeginEdit
+        oldValue = DataGridViewUserControl1(e.ColumnIndex, e.RowIndex).Value
+    End Sub
+
+    ''' <summary>
+    ''' The typed value is replaced here by the number rounded and clamped for the map type (one
+    ''' undo step), or by the old value when it is not a number.
+    ''' </summary>
+    Private Sub DataGridViewUserControl1_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DataGridViewUserControl1.CellEndEdit
+        Dim cell As DataGridViewCell = DataGridViewUserControl1(e.ColumnIndex, e.RowIndex)
+        Dim typed As Double
+        If Not Double.TryParse(cell.Value, typed) Then
+            cell.Value = oldValue
+            MessageBox.Show(My.Resources.not_number_message, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End If
+        Dim value As Single = RoundValue(typed, Form1.datatype)
+        If value.Equals(oldValue) Then
+            cell.Value = oldValue
+            Return
+        End If
+        Form1.adjtable_undo_push()
+        Form1.adjtabledata(e.ColumnIndex, e.RowIndex) = value
+        cell.Value = value
+        cell.Style.BackColor = Form1.igtocolor(value, 255)
+        Form1.adjtableSaveFlag = False
+        If Form1.fullpathname <> "" Then
+            Form1.SaveSToolStripMenuItem.Enabled = True
+            Form1.SaveToolStripButton.Enabled = True
+        End If
+        If Form1.adjgraphform IsNot Nothing Then
+            Form1.adjgraphform.Invalidate()
+        End If
+    End Sub
+
+    ' Mono converts typed text to the type of the old value, so text that is not a number ends here.
+    Private Sub DataGridViewUserControl1_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles DataGridViewUserControl1.DataError
+        DataGridViewUserControl1.CancelEdit()
+        MessageBox.Show(My.Resources.not_number_message, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    ' The closing handlers use the parent window: after the main window is gone, the default
+    ' instance Form1 would make a new one.
+    Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        Dim main As Form1 = TryCast(MdiParent, Form1)
+        If main Is Nothing OrElse e.CloseReason = CloseReason.MdiFormClosing Then Return
+        If main.adjtableform Is Me And main.adjtableSaveFlag = False Then
+            If MessageBox.Show(My.Resources.nosaveopen_message, My.Resources.messagebox_warning, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then
+                e.Cancel = True
+            Else
+                main.adjtableSaveFlag = True
+            End If
+        End If
+    End Sub
+
+    Private Sub Form2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Dim main As Form1 = TryCast(MdiParent, Form1)
+        If main IsNot Nothing AndAlso main.adjtableform Is Me Then
+            main.adjtableform = Nothing
+            main.adjtable_close()
+        End If
+    End Sub
+
 End Class
