@@ -129,7 +129,6 @@ Partial Public Class Form1
             For r As Integer = 0 To 20
                 For i As Integer = 0 To 28
                     adjtableform.DataGridViewUserControl1(i, r).Value = adjtabledata(i, r)
-                    adjtableform.DataGridViewUserControl1(i, r).Style.BackColor = igtocolor(adjtabledata(i, r), 255)
                 Next
             Next
         End If

@@ -20,7 +20,8 @@ Public Class Form2
         Me.DataGridViewUserControl1.AllowUserToResizeRows = False
         Me.DataGridViewUserControl1.Dock = DockStyle.Fill
         Me.DataGridViewUserControl1.Name = "DataGridViewUserControl1"
-        Me.DataGridViewUserControl1.RowHeadersWidth = 56
+        Me.DataGridViewUserControl1.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        Me.DataGridViewUserControl1.RowHeadersWidth = 64
         Me.DataGridViewUserControl1.DefaultCellStyle.Format = "0.0"
         Me.DataGridViewUserControl1.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         For i As Integer = 0 To 28
@@ -71,7 +72,6 @@ Public Class Form2
         Form1.adjtable_undo_push()
         Form1.adjtabledata(e.ColumnIndex, e.RowIndex) = value
         cell.Value = value
-        cell.Style.BackColor = Form1.igtocolor(value, 255)
         Form1.adjtableSaveFlag = False
         If Form1.fullpathname <> "" Then
             Form1.SaveSToolStripMenuItem.Enabled = True
@@ -80,6 +80,14 @@ Public Class Form2
         If Form1.adjgraphform IsNot Nothing Then
             Form1.adjgraphform.Invalidate()
         End If
+    End Sub
+
+    ' Each cell is coloured by its value, with white text on the dark colours.
+    Private Sub DataGridViewUserControl1_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DataGridViewUserControl1.CellFormatting
+        If e.RowIndex < 0 Or e.ColumnIndex < 0 OrElse Not IsNumeric(e.Value) Then Return
+        Dim c As Color = Form1.igtocolor(e.Value, 255)
+        e.CellStyle.BackColor = c
+        e.CellStyle.ForeColor = If(c.R * 0.299 + c.G * 0.587 + c.B * 0.114 < 128, Color.White, Color.Black)
     End Sub
 
     ' Mono converts typed text to the type of the old value, so text that is not a number ends here.

@@ -25,17 +25,18 @@ Public Class Form5
         MyBase.OnPaint(e)
         Dim data(,) As Single = Form1.adjtabledata
         Dim type As Integer = Form1.datatype
-        Dim area As New Rectangle(50, 10, ClientSize.Width - 60, ClientSize.Height - 30)
+        Dim area As New Rectangle(50, 10, ClientSize.Width - 75, ClientSize.Height - 30)
         If data Is Nothing Or area.Width < 10 Or area.Height < 10 Then Return
         Dim vmin As Single = VALUE_MIN(type), vmax As Single = VALUE_MAX(type)
         Dim g As Graphics = e.Graphics
+        Dim centre As New StringFormat With {.Alignment = StringAlignment.Center}
         g.DrawRectangle(Pens.Gray, area)
         g.DrawString(vmax.ToString(), Font, Brushes.Black, 2, area.Top)
         g.DrawString(vmin.ToString(), Font, Brushes.Black, 2, area.Bottom - Font.Height)
         For i As Integer = 0 To 28 Step 4
             Dim x As Single = area.Left + area.Width * i / 28
             g.DrawLine(Pens.LightGray, x, area.Top, x, area.Bottom)
-            g.DrawString((1000 + i * 500).ToString(), Font, Brushes.Black, x - 14, area.Bottom + 2)
+            g.DrawString((1000 + i * 500).ToString(), Font, Brushes.Black, x, area.Bottom + 2, centre)
         Next
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         For r As Integer = 20 To 0 Step -1

@@ -48,7 +48,9 @@ Public Class MapTests
                 Assert.Equal("100.0", Type(5, 6, "500"))
                 Assert.Equal("-100.0", Type(5, 7, "-500"))
                 Assert.Equal("100.0", Type(5, 6, "abc"))
+                Assert.Equal("The value is not a number.", Messages.Single())
                 Assert.Equal(100.0F, Main.adjtabledata(5, 6))
+                Assert.False(Main.SaveToolStripButton.Enabled)
             End Sub)
     End Sub
 
@@ -98,15 +100,16 @@ Public Class MapTests
     End Sub
 
     <Fact>
-    Public Sub ClosingTheTableAsksAndDisablesItems()
+    Public Sub NewAndCloseAskBeforeDroppingEdits()
         Run(Sub()
                 Assert.False(Main.GraphToolStripButton.Enabled)
                 Assert.False(Main.EditEToolStripMenuItem.Enabled)
                 NewMap()
                 Type(0, 0, "1")
+                Main.NewToolStripButton.PerformClick()
                 Main.adjtableform.Close()
-                Assert.Equal(1, Messages.Count)
-                Assert.NotNull(Main.adjtableform)
+                Assert.Equal(2, Messages.Count)
+                Assert.Equal(1.0F, Main.adjtabledata(0, 0))
                 Reply("OK")
                 Main.adjtableform.Close()
                 Assert.Null(Main.adjtableform)
