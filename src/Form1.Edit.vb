@@ -14,7 +14,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub UndoUToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoUToolStripMenuItem.Click
-        If adjtableform Is Nothing OrElse adjUndoHistory = 0 Then Exit Sub
+        If adjtableform Is Nothing OrElse Not adjtableform.DataGridViewUserControl1.EndEdit() OrElse adjUndoHistory = 0 Then Exit Sub
         adjtable_undo_store(adjUndoHistory)
         adjUndoHistory -= 1
         adjRedoHistory += 1
@@ -23,7 +23,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub RedoRToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedoRToolStripMenuItem.Click
-        If adjtableform Is Nothing OrElse adjRedoHistory = 0 Then Exit Sub
+        If adjtableform Is Nothing OrElse Not adjtableform.DataGridViewUserControl1.EndEdit() OrElse adjRedoHistory = 0 Then Exit Sub
         adjUndoHistory += 1
         adjRedoHistory -= 1
         adjtabledata = adjtableundo(adjUndoHistory).Clone()
