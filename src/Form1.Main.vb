@@ -4,6 +4,8 @@ Partial Public Class Form1
         ' Timer1_Tick polls the ENIGMA only while connected.
         Timer1.Start()
         DataTypeChange()
+        ' Read and Open fill adjtabledata before a table exists, so it is there from the start.
+        NewDataInitialize()
         mruList = New BrariLio.MRUMenu(RecentFilesToolStripMenuItem, "Software\PrivaVia\RecentFiles")
     End Sub
 

@@ -1,10 +1,5 @@
 Partial Public Class Form1
 
-    Private Sub Map_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        ' Read and Open fill adjtabledata before a table exists, so it is there from the start.
-        adjtabledata = New Single(28, 20) {}
-    End Sub
-
     Public Sub NewDataInitialize()
         adjtabledata = New Single(28, 20) {}
         title = ""
@@ -54,6 +49,9 @@ Partial Public Class Form1
         adjtableform = New Form2
         adjtableform.MdiParent = Me
         adjtableform.Text = filename
+        ' A table opened from other data does not undo into the map it replaced.
+        adjUndoHistory = 0
+        adjRedoHistory = 0
         adjtable_refresh()
         adjtableform.Show()
         adjtableSaveFlag = True
