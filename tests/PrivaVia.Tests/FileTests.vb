@@ -1,0 +1,103 @@
+Public Class FileTests
+    Private Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "privavia-file-" & Process.GetCurrentProcess().Id)).FullName
+
+    ''' <summary>Answers the next file dialog with name and presses button (Save or Open).</summary>
+    Private Shared Sub FileDialog(ByVal name As String, ByVal button As String)
+        OnModal(Sub(f)
+                    Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(Dir, name)
+                    Click(f, button)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SavedMapReopensFromRecentFiles()
+        Dim file = Path.Combine(Dir, "a.map")
+        Run(Sub()
+                Main.IgnitionMAPToolStripMenuItem.PerformClick()
+                Main.adjtabledata(3, 4) = 12.3
+                Main.adjtabledata(28, 20) = 90
+                OnModal(Sub(f)
+                            Find(Of TextBox)(f, Function(t) t.MaxLength = 128).Text = "My title"
+                            Find(Of TextBox)(f, Function(t) t.MaxLength = 256).Text = "My comment"
+                            Click(f, "OK")
+                        End Sub)
+                Main.PropertyPToolStripMenuItem.PerformClick()
+                Assert.Equal("My title", Main.TitleToolStripStatusLabel.Text)
+                Assert.False(Main.adjtableSaveFlag)
+                FileDialog("a", "Save")
+                Main.SaveAsAToolStripMenuItem.PerformClick()
+                Assert.Equal(2048, New FileInfo(file).Length)
+                Assert.Equal("a.map", Main.FilenameToolStripStatusLabel.Text)
+                Main.CloseCToolStripMenuItem.PerformClick()
+                Assert.Empty(Messages)
+                Assert.Null(Main.adjtableform)
+                Assert.Equal("", Main.TitleToolStripStatusLabel.Text)
+            End Sub)
+        Run(Sub()
+                Main.FuelAdjMAPToolStripMenuItem.PerformClick()
+                Main.RecentFilesToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text.EndsWith(file)).PerformClick()
+                Assert.Equal(2, Main.datatype)
+                Assert.True(Main.IgnitionMAPToolStripMenuItem.Checked)
+                Assert.Equal(12.3F, Main.adjtabledata(3, 4))
+                Assert.Equal(90.0F, Main.adjtabledata(28, 20))
+                Assert.Equal(0.0F, Main.adjtabledata(0, 0))
+                Assert.Equal("My title", Main.title)
+                Assert.Equal("My comment", Main.CommentToolStripStatusLabel.Text)
+                Assert.Equal(file, Main.fullpathname)
+                Assert.True(Main.SaveSToolStripMenuItem.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAfterEditWritesWithoutAsking()
+        Dim file = Path.Combine(Dir, "b.map")
+        Run(Sub()
+                Main.NewNToolStripMenuItem.PerformClick()
+                Assert.False(Main.SaveSToolStripMenuItem.Enabled)
+                FileDialog("b.map", "Save")
+                Main.SaveAsAToolStripMenuItem.PerformClick()
+                Assert.True(Main.SaveToolStripButton.Enabled)
+                Main.adjtableform.DataGridViewUserControl1.Item(5, 5).Value = -20
+                Assert.False(Main.adjtableSaveFlag)
+                Main.CloseCToolStripMenuItem.PerformClick()
+                Assert.NotNull(Main.adjtableform)
+                Main.SaveSToolStripMenuItem.PerformClick()
+                Assert.True(Main.adjtableSaveFlag)
+                Assert.Equal(1, Messages.Count)
+                Main.adjtabledata(5, 5) = 0
+                Main.mapfile_open(file)
+                Assert.Equal(-20.0F, Main.adjtabledata(5, 5))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAFileThatIsNotAMapSaysSo()
+        IO.File.WriteAllBytes(Path.Combine(Dir, "short.map"), New Byte(99) {})
+        IO.File.WriteAllBytes(Path.Combine(Dir, "zero.map"), New Byte(2047) {})
+        Run(Sub()
+                For Each name In {"short.map", "zero.map"}
+                    FileDialog(name, "Open")
+                    Main.OpenToolStripButton.PerformClick()
+                Next
+                Assert.Equal({PrivaVia.My.Resources.mapfile_error, PrivaVia.My.Resources.mapfile_error}, Messages)
+                Assert.Null(Main.adjtableform)
+                Assert.True(String.IsNullOrEmpty(Main.fullpathname))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportCsvWrites21RowsOf32Values()
+        Run(Sub()
+                Main.NewNToolStripMenuItem.PerformClick()
+                Main.adjtabledata(0, 0) = 7.5
+                Main.adjtable_refresh()
+                FileDialog("e.csv", "Save")
+                Main.ExportCSVToolStripMenuItem.PerformClick()
+                Dim rows = IO.File.ReadAllLines(Path.Combine(Dir, "e.csv"))
+                Assert.Equal(21, rows.Length)
+                Assert.All(rows, Sub(r) Assert.Equal(32, r.Split(","c).Count(Function(v) v.Trim(vbTab, "{"c, "}"c) <> "")))
+                Assert.StartsWith(vbTab & "{0,", rows(0))
+                Assert.StartsWith(vbTab & "{15,", rows(20))
+            End Sub)
+    End Sub
+End Class
