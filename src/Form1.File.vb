@@ -71,7 +71,6 @@ Partial Public Class Form1
         adjtable_open()
         adjform_init()
         adjgraph_open()
-        adjtableSaveFlag = True
         mapfile_labels()
         mruList.AddFile(path)
     End Sub
@@ -104,6 +103,7 @@ Partial Public Class Form1
         savedate = now
         fullpathname = path
         filename = IO.Path.GetFileName(path)
+        adjtableform.Text = filename
         adjtableSaveFlag = True
         mapfile_labels()
         mruList.AddFile(path)

@@ -57,7 +57,11 @@ Public Class FileTests
                 FileDialog("b.map", "Save")
                 Main.SaveAsAToolStripMenuItem.PerformClick()
                 Assert.True(Main.SaveToolStripButton.Enabled)
-                Main.adjtableform.DataGridViewUserControl1.Item(5, 5).Value = -20
+                Dim grid = Main.adjtableform.DataGridViewUserControl1
+                grid.CurrentCell = grid(5, 5)
+                grid.BeginEdit(True)
+                grid.EditingControl.Text = "-20"
+                grid.EndEdit()
                 Assert.False(Main.adjtableSaveFlag)
                 Main.CloseCToolStripMenuItem.PerformClick()
                 Assert.NotNull(Main.adjtableform)
