@@ -40,7 +40,7 @@ Partial Public Class Form1
         End Try
         ' Cells as Read decodes them: 32 two-byte cells a row, cell k = row k \ 29, column k Mod 29.
         For k As Integer = 0 To If(t < 0, -1, 608)
-            Dim a As Integer = (k \ 29 * 32 + k Mod 29) * 2
+            Dim a As Integer = ((k \ 29) * 32 + k Mod 29) * 2
             Dim v As Single = readTemp(a) * 256 + readTemp(a + 1)
             If t = 0 AndAlso v >= 32768 Then v -= 65536
             v /= If(t < 2, 2, 10)
@@ -81,7 +81,7 @@ Partial Public Class Form1
     Private Sub mapfile_save(ByVal path As String)
         Dim now As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
         For k As Integer = 0 To 608
-            Dim a As Integer = (k \ 29 * 32 + k Mod 29) * 2
+            Dim a As Integer = ((k \ 29) * 32 + k Mod 29) * 2
             Dim v As Integer = Math.Round(adjtabledata(k Mod 29, 20 - k \ 29) * If(datatype < 2, 2, 10))
             If v < 0 Then v += 65536
             readTemp(a) = v \ 256

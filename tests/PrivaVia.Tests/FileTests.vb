@@ -27,7 +27,9 @@ Public Class FileTests
                 FileDialog("a", "Save")
                 Main.SaveAsAToolStripMenuItem.PerformClick()
                 Assert.Equal(2048, New FileInfo(file).Length)
+                Assert.Equal(123, IO.File.ReadAllBytes(file)(1031))
                 Assert.Equal("a.map", Main.FilenameToolStripStatusLabel.Text)
+                Assert.Equal("a.map", Main.adjtableform.Text)
                 Main.CloseCToolStripMenuItem.PerformClick()
                 Assert.Empty(Messages)
                 Assert.Null(Main.adjtableform)
@@ -79,13 +81,14 @@ Public Class FileTests
         IO.File.WriteAllBytes(Path.Combine(Dir, "short.map"), New Byte(99) {})
         IO.File.WriteAllBytes(Path.Combine(Dir, "zero.map"), New Byte(2047) {})
         Run(Sub()
+                Main.NewNToolStripMenuItem.PerformClick()
                 For Each name In {"short.map", "zero.map"}
                     FileDialog(name, "Open")
                     Main.OpenToolStripButton.PerformClick()
                 Next
                 Assert.Equal({PrivaVia.My.Resources.mapfile_error, PrivaVia.My.Resources.mapfile_error}, Messages)
-                Assert.Null(Main.adjtableform)
-                Assert.True(String.IsNullOrEmpty(Main.fullpathname))
+                Assert.Equal("newmap.map", Main.adjtableform.Text)
+                Assert.Equal("newmap.map", Main.FilenameToolStripStatusLabel.Text)
             End Sub)
     End Sub
 
