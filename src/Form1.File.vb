@@ -60,8 +60,6 @@ Partial Public Class Form1
         datatype = t
         DataTypeChange()
         adjtabledata = d
-        adjUndoHistory = 0
-        adjRedoHistory = 0
         version = ByteToString(1536, 32).Trim(vbNullChar)
         model = ByteToString(1568, 32).Trim(vbNullChar)
         savedate = ByteToString(1600, 32).Trim(vbNullChar)
