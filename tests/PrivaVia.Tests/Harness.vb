@@ -129,7 +129,7 @@ Public Module Enigma
 
     Public Sub Start(Optional ByVal args As String = "3000 512")
         [Stop]()
-        Dim root = AppDomain.CurrentDomain.BaseDirectory
+        Dim root = Path.GetDirectoryName(GetType(Ui).Assembly.Location)
         Do Until Directory.Exists(Path.Combine(root, "stubs"))
             root = Path.GetDirectoryName(root.TrimEnd("/"c))
         Loop
