@@ -15,11 +15,13 @@ Public Class Form9
         Me.DataGridView1.AllowUserToResizeRows = False
         Me.DataGridView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.RowHeadersWidth = 56
+        Me.DataGridView1.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        Me.DataGridView1.RowHeadersWidth = 64
         Me.DataGridView1.DefaultCellStyle.Format = "0.0"
+        Me.DataGridView1.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         For i As Integer = 0 To 28
             Me.DataGridView1.Columns.Add("Rpm" & i, CStr(1000 + i * 500))
-            Me.DataGridView1.Columns(i).Width = 44
+            Me.DataGridView1.Columns(i).Width = 46
             Me.DataGridView1.Columns(i).ValueType = GetType(String)
             Me.DataGridView1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
@@ -30,6 +32,7 @@ Public Class Form9
         Me.ClientSize = New System.Drawing.Size(800, 460)
         Me.Controls.Add(Me.DataGridView1)
         Me.Name = "Form9"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "Accel pump map"
         Me.ResumeLayout(False)
     End Sub
