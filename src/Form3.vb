@@ -24,6 +24,7 @@ Public Class Form3
             Values(i) = New Label With {.Name = "Label" & i, .AutoSize = True, .Location = New Point(8, 8 + i * 20)}
             Me.Controls.Add(Values(i))
         Next
+        Me.AutoScroll = True
         Me.ClientSize = New Size(220, 272)
         Me.MaximizeBox = False
         Me.Text = "Panel"
