@@ -5,14 +5,9 @@ Public Class LiveTests
         Enigma.Stop()
     End Sub
 
-    ' Starts the stand-in, waits for its first answer (a starting one can miss the program's 100 ms wait), then connects.
     Private Sub Linked(ByVal args As String)
-        File.Delete(Enigma.Port) ' a killed socat leaves its link behind, and Start would not wait for the new one
+        File.Delete(Enigma.Port) ' Stop kills socat, which leaves its link behind: Start would not wait for the new one
         Enigma.Start(args)
-        Dim h = PrivaVia.Kernel32.CreateFile(Enigma.Port, 0, 0, IntPtr.Zero, 3, 0, IntPtr.Zero), st As New PrivaVia.Kernel32.COMSTAT
-        PrivaVia.Kernel32.WriteFile(h, "s00", 3, 0, IntPtr.Zero)
-        Pump(3000, Function() PrivaVia.Kernel32.ClearCommError(h, 0, st) AndAlso st.cbInQue >= 71)
-        PrivaVia.Kernel32.CloseHandle(h)
         Connect()
     End Sub
 
@@ -69,9 +64,9 @@ Public Class LiveTests
     Public Sub TestShowsTheRawStatusFields()
         Run(Sub()
                 Linked("3000 512")
+                Assert.True(Pump(3000, Function() Main.status_split(1) = "0BB8"))
                 Dim seen = ""
                 OnModal(Sub(f)
-                            Pump(3000, Function() Texts(f).Contains("Field 1: 0BB8"))
                             seen = Texts(f)
                             Click(f, "Close")
                         End Sub)
