@@ -17,6 +17,7 @@ Public Class Form12
         Me.Label1.Text = "Password"
         Me.TextBox1.Location = New Point(80, 18)
         Me.TextBox1.MaxLength = 15
+        Me.TextBox1.TabIndex = 0
         Me.TextBox1.Size = New Size(168, 20)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.TextBox1)

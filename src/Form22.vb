@@ -16,6 +16,7 @@ Public Class Form22
         Me.SuspendLayout()
         Me.CheckBox1.AutoSize = True
         Me.CheckBox1.Location = New Point(12, 12)
+        Me.CheckBox1.TabIndex = 0
         Me.CheckBox1.Text = "Loopback on"
         Me.Label1.AutoSize = True
         Me.Label1.Location = New Point(12, 45)
@@ -23,7 +24,8 @@ Public Class Form22
         Me.NumericUpDown1.Location = New Point(128, 43)
         Me.NumericUpDown1.Maximum = 1000
         Me.NumericUpDown1.Size = New Size(120, 20)
-        Me.ClientSize = New Size(260, 115)
+        Me.NumericUpDown1.TabIndex = 1
+        Me.ClientSize = New Size(260, 120)
         Me.Controls.Add(Me.CheckBox1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.NumericUpDown1)

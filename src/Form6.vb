@@ -41,17 +41,21 @@ Public Class Form6
         Me.NumericUpDown1.Location = New Point(80, 18)
         Me.NumericUpDown1.Maximum = 1023
         Me.NumericUpDown1.Size = New Size(80, 20)
+        Me.NumericUpDown1.TabIndex = 0
         Me.NumericUpDown2.Location = New Point(80, 48)
         Me.NumericUpDown2.Maximum = 1023
         Me.NumericUpDown2.Size = New Size(80, 20)
+        Me.NumericUpDown2.TabIndex = 2
         Me.ClosedButton.Location = New Point(173, 16)
         Me.ClosedButton.Size = New Size(75, 23)
+        Me.ClosedButton.TabIndex = 1
         Me.ClosedButton.Text = "Take live"
         Me.FullButton.Location = New Point(173, 46)
         Me.FullButton.Size = New Size(75, 23)
+        Me.FullButton.TabIndex = 3
         Me.FullButton.Text = "Take live"
         Me.Timer1.Enabled = True
-        Me.ClientSize = New Size(260, 140)
+        Me.ClientSize = New Size(260, 145)
         Me.Controls.AddRange(New Control() {Me.Label1, Me.Label2, Me.Label3, Me.LiveLabel, Me.NumericUpDown1, Me.NumericUpDown2, Me.ClosedButton, Me.FullButton})
         Me.Offset = &H20
         Me.Text = "TPS setting"

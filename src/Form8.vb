@@ -19,6 +19,7 @@ Public Class Form8
         Me.NumericUpDown1.Location = New Point(128, 18)
         Me.NumericUpDown1.Maximum = 14000
         Me.NumericUpDown1.Size = New Size(120, 20)
+        Me.NumericUpDown1.TabIndex = 0
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.NumericUpDown1)
         Me.Offset = &H0

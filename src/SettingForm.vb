@@ -5,6 +5,7 @@
 Public MustInherit Class SettingForm
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents ButtonPanel As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents OKButton As System.Windows.Forms.Button
     Friend WithEvents CancelButton1 As System.Windows.Forms.Button
     Protected Offset As Integer
@@ -14,23 +15,28 @@ Public MustInherit Class SettingForm
     End Sub
 
     Private Sub InitializeComponent()
+        Me.ButtonPanel = New System.Windows.Forms.FlowLayoutPanel
         Me.OKButton = New System.Windows.Forms.Button
         Me.CancelButton1 = New System.Windows.Forms.Button
         Me.SuspendLayout()
-        Me.OKButton.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
-        Me.OKButton.Location = New Point(92, 75)
+        Me.ButtonPanel.Controls.Add(Me.CancelButton1)
+        Me.ButtonPanel.Controls.Add(Me.OKButton)
+        Me.ButtonPanel.Dock = DockStyle.Bottom
+        Me.ButtonPanel.FlowDirection = FlowDirection.RightToLeft
+        Me.ButtonPanel.Padding = New Padding(6)
+        Me.ButtonPanel.Size = New Size(260, 41)
+        Me.ButtonPanel.TabIndex = 99
         Me.OKButton.Size = New Size(75, 23)
+        Me.OKButton.TabIndex = 0
         Me.OKButton.Text = "OK"
-        Me.CancelButton1.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         Me.CancelButton1.DialogResult = DialogResult.Cancel
-        Me.CancelButton1.Location = New Point(173, 75)
         Me.CancelButton1.Size = New Size(75, 23)
+        Me.CancelButton1.TabIndex = 1
         Me.CancelButton1.Text = "Cancel"
         Me.AcceptButton = Me.OKButton
         Me.CancelButton = Me.CancelButton1
-        Me.ClientSize = New Size(260, 110)
-        Me.Controls.Add(Me.OKButton)
-        Me.Controls.Add(Me.CancelButton1)
+        Me.ClientSize = New Size(260, 95)
+        Me.Controls.Add(Me.ButtonPanel)
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
