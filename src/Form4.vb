@@ -37,11 +37,11 @@ Public Class Form4
         Me.Button2.Text = "Cancel"
         Me.AcceptButton = Me.Button1
         Me.CancelButton = Me.Button2
-        Me.ClientSize = New Size(262, 80)
-        Me.Controls.AddRange(New Control() {Me.Label1, Me.ComboBox1, Me.Button1, Me.Button2})
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
+        Me.ClientSize = New Size(262, 80)
+        Me.Controls.AddRange(New Control() {Me.Label1, Me.ComboBox1, Me.Button1, Me.Button2})
         Me.Name = "Form4"
         Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterParent

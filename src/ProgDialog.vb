@@ -31,10 +31,10 @@ Public Class ProgDialog
         Me.Button1.Size = New Size(75, 23)
         Me.Button1.TabIndex = 0
         Me.Button1.Text = "Abort"
-        Me.ClientSize = New Size(320, 92)
-        Me.ControlBox = False
-        Me.Controls.AddRange(New Control() {Me.Label1, Me.Label2, Me.ProgressBar1, Me.Button1})
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.ControlBox = False
+        Me.ClientSize = New Size(320, 92)
+        Me.Controls.AddRange(New Control() {Me.Label1, Me.Label2, Me.ProgressBar1, Me.Button1})
         Me.Name = "ProgDialog"
         Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterScreen

@@ -75,7 +75,7 @@ Public Class LinkTests
     Public Sub WriteSendsTheMap()
         Linked(Sub()
                 Dim shown As String = Nothing
-                Dim t = Watch(Sub() If Prog() IsNot Nothing Then shown = Prog().Label2.Text)
+                Dim t = Watch(Sub() If shown Is Nothing AndAlso Prog() IsNot Nothing Then shown = Prog().Label2.Text)
                 WriteMap()
                 t.Dispose()
                 Assert.StartsWith(PrivaVia.My.Resources.title_data_write, shown)
