@@ -33,12 +33,12 @@ Public Class ProgDialog
         Me.Button1.Text = "Abort"
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.ControlBox = False
+        Me.Text = "PrivaVia"
         Me.ClientSize = New Size(320, 92)
         Me.Controls.AddRange(New Control() {Me.Label1, Me.Label2, Me.ProgressBar1, Me.Button1})
         Me.Name = "ProgDialog"
         Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterScreen
-        Me.Text = "PrivaVia"
         Me.ResumeLayout(False)
     End Sub
 
