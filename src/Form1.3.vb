@@ -39,7 +39,7 @@ Partial Public Class Form1
 
             '中止
             If ProgDialog.DialogResult = Windows.Forms.DialogResult.Abort Then
-                MessageBox.Show(title & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 rtn = False
                 Exit For
             End If
@@ -251,7 +251,7 @@ Partial Public Class Form1
 
             '中止
             If ProgDialog.DialogResult = Windows.Forms.DialogResult.Abort Then
-                MessageBox.Show(title & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 rtn = False
                 Exit For
             End If

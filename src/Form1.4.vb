@@ -39,7 +39,7 @@ Partial Public Class Form1
         End If
 
         If ProgDialog.DialogResult = DialogResult.Abort Then '中止ボタンを押したら
-            MessageBox.Show(title & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End If
 
@@ -87,7 +87,7 @@ Partial Public Class Form1
             ProgDialog.Label1.Text = CStr(readpos * 50) & "%"
 
             If ProgDialog.DialogResult = DialogResult.Abort Then '中止ボタンを押したら
-                MessageBox.Show(title & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 bbflag = False
                 Exit Do
             End If

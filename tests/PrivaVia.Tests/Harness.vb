@@ -127,6 +127,11 @@ Public Module Enigma
     Public ReadOnly Port As String = "/tmp/ttyENIGMA-test" & Process.GetCurrentProcess().Id
     Private socat As Process
 
+    ' A stand-in left running would keep the runner's output open after the tests.
+    Sub New()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If socat IsNot Nothing AndAlso Not socat.HasExited Then socat.Kill()
+    End Sub
+
     Public Sub Start(Optional ByVal args As String = "3000 512")
         [Stop]()
         Dim root = Path.GetDirectoryName(GetType(Ui).Assembly.Location)
