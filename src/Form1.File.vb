@@ -29,7 +29,6 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub mapfile_open(ByVal path As String)
         Dim t As Integer = -1
-        Dim d(28, 20) As Single
         Try
             Dim b() As Byte = IO.File.ReadAllBytes(path)
             If b.Length = 2048 Then
@@ -38,16 +37,8 @@ Partial Public Class Form1
             End If
         Catch
         End Try
-        ' Cells as Read decodes them: 32 two-byte cells a row, cell k = row k \ 29, column k Mod 29.
-        For k As Integer = 0 To If(t < 0, -1, 608)
-            Dim a As Integer = ((k \ 29) * 32 + k Mod 29) * 2
-            Dim v As Single = readTemp(a) * 256 + readTemp(a + 1)
-            If t = 0 AndAlso v >= 32768 Then v -= 65536
-            v /= If(t < 2, 2, 10)
-            If v > VALUE_MAX(t) Or v < VALUE_MIN(t) Then t = -1 : Exit For
-            d(k Mod 29, 20 - k \ 29) = v
-        Next
-        If t < 0 Then
+        Dim d(,) As Single = If(t < 0, Nothing, mapimage_cells(t))
+        If d Is Nothing Then
             MessageBox.Show(My.Resources.mapfile_error, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -76,24 +67,55 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Writes the map as Write codes it into readTemp, with the header stamped now, to path.
+    ''' The cells of a bank image in readTemp as Read decodes them (x2, x10 for ignition; fuel adjust
+    ''' signed): 32 two-byte cells a row, row 0 = throttle 0%. Nothing when a cell is out of range.
     ''' </summary>
-    Private Sub mapfile_save(ByVal path As String)
-        Dim now As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
+    Public Function mapimage_cells(ByVal type As Integer) As Single(,)
+        Dim d(28, 20) As Single
         For k As Integer = 0 To 608
             Dim a As Integer = ((k \ 29) * 32 + k Mod 29) * 2
-            Dim v As Integer = Math.Round(adjtabledata(k Mod 29, 20 - k \ 29) * If(datatype < 2, 2, 10))
+            Dim v As Single = readTemp(a) * 256 + readTemp(a + 1)
+            If type = 0 AndAlso v >= 32768 Then v -= 65536
+            v /= If(type = 2, 10, 2)
+            If v > VALUE_MAX(type) Or v < VALUE_MIN(type) Then Return Nothing
+            d(k Mod 29, 20 - k \ 29) = v
+        Next
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Codes cells into readTemp as Write does.
+    ''' </summary>
+    Public Sub mapimage_store(ByVal d(,) As Single, ByVal type As Integer)
+        For k As Integer = 0 To 608
+            Dim a As Integer = ((k \ 29) * 32 + k Mod 29) * 2
+            Dim v As Integer = Math.Round(d(k Mod 29, 20 - k \ 29) * If(type = 2, 10, 2))
             If v < 0 Then v += 65536
             readTemp(a) = v \ 256
             readTemp(a + 1) = v And 255
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Codes the header fields into readTemp(1536..2047) as Write does, the rest of it cleared.
+    ''' </summary>
+    Public Sub mapimage_header(ByVal version As String, ByVal model As String, ByVal savedate As String, ByVal type As Integer, ByVal title As String, ByVal comment As String)
         Array.Clear(readTemp, 1536, 512)
-        StringToByte(1536, version, 32)
-        StringToByte(1568, model, 32)
-        StringToByte(1600, now, 32)
-        StringToByte(1632, DATATYPE_CONST(datatype), 32)
-        StringToByte(1664, title, 128)
-        StringToByte(1792, comment, 256)
+        StringToByte(1536, version & "", 32)
+        StringToByte(1568, model & "", 32)
+        StringToByte(1600, savedate, 32)
+        StringToByte(1632, DATATYPE_CONST(type), 32)
+        StringToByte(1664, title & "", 128)
+        StringToByte(1792, comment & "", 256)
+    End Sub
+
+    ''' <summary>
+    ''' Writes the map as Write codes it into readTemp, with the header stamped now, to path.
+    ''' </summary>
+    Private Sub mapfile_save(ByVal path As String)
+        Dim now As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
+        mapimage_store(adjtabledata, datatype)
+        mapimage_header(version, model, now, datatype, title, comment)
         Try
             IO.File.WriteAllBytes(path, readTemp.Take(2048).ToArray())
         Catch ex As Exception

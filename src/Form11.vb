@@ -115,19 +115,8 @@ Public Class Form11
     ''' </summary>
     Private Sub Encode(ByVal savedate As String)
         Array.Clear(Form1.readTemp, 0, 2048)
-        For j As Integer = 0 To 20
-            For i As Integer = 0 To 28
-                Dim v As Integer = Form1.accelpumpdata(i, 20 - j) * 2
-                Form1.readTemp((j * 32 + i) * 2) = v \ 256
-                Form1.readTemp((j * 32 + i) * 2 + 1) = v And 255
-            Next
-        Next
-        Form1.StringToByte(1536, Form1.accelpumpVersion & "", 32)
-        Form1.StringToByte(1568, Form1.accelpumpmodel & "", 32)
-        Form1.StringToByte(1600, savedate, 32)
-        Form1.StringToByte(1632, Appsetting.DATATYPE_CONST(3), 32)
-        Form1.StringToByte(1664, Form1.accelpumptitle & "", 128)
-        Form1.StringToByte(1792, Form1.accelpumpcomment & "", 256)
+        Form1.mapimage_store(Form1.accelpumpdata, 3)
+        Form1.mapimage_header(Form1.accelpumpVersion, Form1.accelpumpmodel, savedate, 3, Form1.accelpumptitle, Form1.accelpumpcomment)
     End Sub
 
     ''' <summary>
@@ -135,14 +124,8 @@ Public Class Form11
     ''' out of range or, for a file, the header is not a pump map's.
     ''' </summary>
     Private Function Decode(ByVal file As Boolean) As Boolean
-        Dim data(28, 20) As Single
-        Dim failed As Boolean = file AndAlso Form1.ByteToString(1632, 32).Trim(vbNullChar) <> Appsetting.DATATYPE_CONST(3)
-        For j As Integer = 0 To 20
-            For i As Integer = 0 To 28
-                data(i, 20 - j) = (Form1.readTemp((j * 32 + i) * 2) * 256 + Form1.readTemp((j * 32 + i) * 2 + 1)) / 2
-                failed = failed Or data(i, 20 - j) > Appsetting.VALUE_MAX(3)
-            Next
-        Next
+        Dim data(,) As Single = Form1.mapimage_cells(3)
+        Dim failed As Boolean = data Is Nothing OrElse file AndAlso Form1.ByteToString(1632, 32).Trim(vbNullChar) <> Appsetting.DATATYPE_CONST(3)
         If failed Then
             MessageBox.Show(If(file, My.Resources.mapfile_error, My.Resources.comm_failure_num), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
