@@ -15,27 +15,8 @@ Public Class Form2
         '
         'DataGridViewUserControl1
         '
-        Me.DataGridViewUserControl1.AllowUserToAddRows = False
-        Me.DataGridViewUserControl1.AllowUserToDeleteRows = False
-        Me.DataGridViewUserControl1.AllowUserToResizeRows = False
-        Me.DataGridViewUserControl1.Dock = DockStyle.Fill
         Me.DataGridViewUserControl1.Name = "DataGridViewUserControl1"
-        Me.DataGridViewUserControl1.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        Me.DataGridViewUserControl1.RowHeadersWidth = 64
-        Me.DataGridViewUserControl1.DefaultCellStyle.Format = "0.0"
-        Me.DataGridViewUserControl1.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        For i As Integer = 0 To 28
-            Dim column As New DataGridViewTextBoxColumn
-            column.HeaderText = (1000 + i * 500).ToString()
-            column.ValueType = GetType(String)
-            column.Width = 46
-            column.SortMode = DataGridViewColumnSortMode.NotSortable
-            Me.DataGridViewUserControl1.Columns.Add(column)
-        Next
-        Me.DataGridViewUserControl1.RowCount = 21
-        For r As Integer = 0 To 20
-            Me.DataGridViewUserControl1.Rows(r).HeaderCell.Value = (100 - r * 5) & "%"
-        Next
+        MapGrid(Me.DataGridViewUserControl1)
         '
         'Form2
         '
@@ -47,6 +28,39 @@ Public Class Form2
         CType(Me.DataGridViewUserControl1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
     End Sub
+
+    ''' <summary>
+    ''' Lays out a map grid: 29 columns headed by rpm, 21 rows headed by throttle % (row 0 = 100%).
+    ''' </summary>
+    Friend Shared Sub MapGrid(ByVal grid As DataGridView)
+        grid.AllowUserToAddRows = False
+        grid.AllowUserToDeleteRows = False
+        grid.AllowUserToResizeRows = False
+        grid.Dock = DockStyle.Fill
+        grid.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        grid.RowHeadersWidth = 64
+        grid.DefaultCellStyle.Format = "0.0"
+        grid.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        For i As Integer = 0 To 28
+            Dim column As New DataGridViewTextBoxColumn
+            column.HeaderText = (1000 + i * 500).ToString()
+            column.ValueType = GetType(String)
+            column.Width = 46
+            column.SortMode = DataGridViewColumnSortMode.NotSortable
+            grid.Columns.Add(column)
+        Next
+        grid.RowCount = 21
+        For r As Integer = 0 To 20
+            grid.Rows(r).HeaderCell.Value = (100 - r * 5) & "%"
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' White text on the dark cell colours, black on the light ones.
+    ''' </summary>
+    Friend Shared Function TextColor(ByVal c As Color) As Color
+        Return If(c.R * 0.299 + c.G * 0.587 + c.B * 0.114 < 128, Color.White, Color.Black)
+    End Function
 
     Private Sub DataGridViewUserControl1_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles DataGridViewUserControl1.CellBeginEdit
         oldValue = DataGridViewUserControl1(e.ColumnIndex, e.RowIndex).Value
@@ -87,7 +101,7 @@ Public Class Form2
         If e.RowIndex < 0 Or e.ColumnIndex < 0 OrElse Not IsNumeric(e.Value) Then Return
         Dim c As Color = Form1.igtocolor(e.Value, 255)
         e.CellStyle.BackColor = c
-        e.CellStyle.ForeColor = If(c.R * 0.299 + c.G * 0.587 + c.B * 0.114 < 128, Color.White, Color.Black)
+        e.CellStyle.ForeColor = TextColor(c)
     End Sub
 
     ' Mono converts typed text to the type of the old value, so text that is not a number ends here.

@@ -10,25 +10,8 @@ Public Class Form9
     Private Sub InitializeComponent()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView
         Me.SuspendLayout()
-        Me.DataGridView1.AllowUserToAddRows = False
-        Me.DataGridView1.AllowUserToDeleteRows = False
-        Me.DataGridView1.AllowUserToResizeRows = False
-        Me.DataGridView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.RowHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        Me.DataGridView1.RowHeadersWidth = 64
-        Me.DataGridView1.DefaultCellStyle.Format = "0.0"
-        Me.DataGridView1.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        For i As Integer = 0 To 28
-            Me.DataGridView1.Columns.Add("Rpm" & i, CStr(1000 + i * 500))
-            Me.DataGridView1.Columns(i).Width = 46
-            Me.DataGridView1.Columns(i).ValueType = GetType(String)
-            Me.DataGridView1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
-        Next
-        Me.DataGridView1.Rows.Add(21)
-        For r As Integer = 0 To 20
-            Me.DataGridView1.Rows(r).HeaderCell.Value = (100 - r * 5) & "%"
-        Next
+        Form2.MapGrid(Me.DataGridView1)
         Me.ClientSize = New System.Drawing.Size(800, 460)
         Me.Controls.Add(Me.DataGridView1)
         Me.Name = "Form9"
@@ -106,7 +89,7 @@ Public Class Form9
         Dim c As Color = Form1.igtocolor(value, 255)
         Form1.datatype = t
         DataGridView1(i, r).Style.BackColor = c
-        DataGridView1(i, r).Style.ForeColor = If(c.R * 0.299 + c.G * 0.587 + c.B * 0.114 < 128, Color.White, Color.Black)
+        DataGridView1(i, r).Style.ForeColor = Form2.TextColor(c)
         DataGridView1(i, r).Value = value
     End Sub
 
