@@ -44,18 +44,23 @@ Public Module Ui
                     action()
                 Catch ex As Exception
                     err = ex
+                Finally
+                    DropMain()
                 End Try
             End Sub, MethodInvoker))
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
 
     Private Sub NewMain()
-        If Main.ConnectToolStripMenuItem.Checked Then Main.Disconnect()
-        PrivaVia.My.MyProject.Forms.Form1 = Nothing
         handlers.Clear()
         Messages.Clear()
         Main.Show()
         Pump(100)
+    End Sub
+
+    Private Sub DropMain()
+        If Main.ConnectToolStripMenuItem.Checked Then Main.Disconnect()
+        PrivaVia.My.MyProject.Forms.Form1 = Nothing
     End Sub
 
     Private Sub Poll(ByVal sender As Object, ByVal e As EventArgs)
@@ -122,9 +127,14 @@ Public Module Enigma
     Public ReadOnly Port As String = "/tmp/ttyENIGMA-test" & Process.GetCurrentProcess().Id
     Private socat As Process
 
+    ' A stand-in left running would keep the runner's output open after the tests.
+    Sub New()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If socat IsNot Nothing AndAlso Not socat.HasExited Then socat.Kill()
+    End Sub
+
     Public Sub Start(Optional ByVal args As String = "3000 512")
         [Stop]()
-        Dim root = AppDomain.CurrentDomain.BaseDirectory
+        Dim root = Path.GetDirectoryName(GetType(Ui).Assembly.Location)
         Do Until Directory.Exists(Path.Combine(root, "stubs"))
             root = Path.GetDirectoryName(root.TrimEnd("/"c))
         Loop
