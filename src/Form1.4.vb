@@ -35,12 +35,12 @@ Partial Public Class Form1
 
         If commBusy Then
             MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 通信エラー
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         If ProgDialog.DialogResult = DialogResult.Abort Then '中止ボタンを押したら
             MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         ' The address is offset + &H2000 padded to four hex digits, e.g. offset &H0100 gives
@@ -48,24 +48,24 @@ Partial Public Class Form1
         Me.wDATA = "i" & socketNo.ToString("D2") & ":" & Microsoft.VisualBasic.Right("000" & Hex(offset + &H2000), 4) & ":"
         dLen = Len(wDATA)
         If write_read_comm(6) = False Then
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         If bRet = False Or rLen <> 6 Then
             MessageBox.Show(My.Resources.comm_failure_length & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの長さが異常です。
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         If rDATA(0) = &H45 Or rDATA(1) = &H31 Then
             MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' ソケットが使用中です。
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         ' The reply must start with "I" (&H49) and echo the same four address characters that were
         ' sent.
         If rDATA(0) <> &H49 Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Microsoft.VisualBasic.Right("000" & Hex(offset + &H2000), 4)) Then
             MessageBox.Show(My.Resources.comm_failure_format & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容が異常です。
-            Return False
+            bbflag = False : GoTo Ret1
         End If
 
         readpos = 0
