@@ -1,4 +1,8 @@
-'PLACEHOLDER: replaced by the form's real code.
 Public Class Form15
-    Inherits System.Windows.Forms.Form
+    Inherits OnOffSettingForm
+
+    Public Sub New()
+        MyBase.New("Replacer setting", "Replacer on", "Injector ratio (%)", &H60)
+    End Sub
+
 End Class

@@ -1,4 +1,8 @@
-'PLACEHOLDER: replaced by the form's real code.
 Public Class Form22
-    Inherits System.Windows.Forms.Form
+    Inherits OnOffSettingForm
+
+    Public Sub New()
+        MyBase.New("Loopback setting", "Loopback on", "Target rate", &H80)
+    End Sub
+
 End Class
