@@ -148,6 +148,7 @@ Public Module Enigma
         If Not socat.HasExited Then socat.Kill()
         socat.WaitForExit()
         socat = Nothing
-        Pump(2000, Function() Not File.Exists(Port))
+        ' A killed socat leaves its link behind, and the next Start must not take it for its own.
+        File.Delete(Port)
     End Sub
 End Module

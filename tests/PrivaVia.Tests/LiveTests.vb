@@ -6,7 +6,6 @@ Public Class LiveTests
     End Sub
 
     Private Sub Linked(ByVal args As String)
-        File.Delete(Enigma.Port) ' Stop kills socat, which leaves its link behind: Start would not wait for the new one
         Enigma.Start(args)
         Connect()
     End Sub
