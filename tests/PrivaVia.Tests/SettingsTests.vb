@@ -1,12 +1,15 @@
 Public Class SettingsTests
 
-    ''' <summary>Answers the next modal window: a message box is closed, a T gets answer once its read is done.</summary>
+    ''' <summary>
+    ''' Answers the next modal window: a message box is closed, a T gets answer once its read is done
+    ''' and no poll is under way (a click inside a poll's DoEvents would wait on that poll).
+    ''' </summary>
     Private Sub Expect(Of T As Form)(ByVal answer As Action(Of T))
         OnModal(Sub(f)
                     If TypeOf f IsNot T Then f.Close() : Return
                     Dim timer As New Timer With {.Interval = 20}
                     AddHandler timer.Tick, Sub()
-                                               If Main.commUse Then Return
+                                               If Main.commUse OrElse Main.commBusy Then Return
                                                timer.Dispose()
                                                answer(TryCast(f, T))
                                            End Sub
