@@ -1,5 +1,5 @@
 Public Class FileTests
-    Private Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "privavia-file-" & Process.GetCurrentProcess().Id)).FullName
+    Private Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "privavia-file-" & Guid.NewGuid().ToString("N"))).FullName
 
     ''' <summary>Answers the next file dialog with name and presses button (Save or Open).</summary>
     Private Shared Sub FileDialog(ByVal name As String, ByVal button As String)

@@ -134,6 +134,8 @@ Public Module Enigma
 
     Public Sub Start(Optional ByVal args As String = "3000 512")
         [Stop]()
+        ' A killed socat leaves its link behind, and Start must not take it for the new one.
+        File.Delete(Port)
         Dim root = Path.GetDirectoryName(GetType(Ui).Assembly.Location)
         Do Until Directory.Exists(Path.Combine(root, "stubs"))
             root = Path.GetDirectoryName(root.TrimEnd("/"c))
@@ -148,7 +150,5 @@ Public Module Enigma
         If Not socat.HasExited Then socat.Kill()
         socat.WaitForExit()
         socat = Nothing
-        ' A killed socat leaves its link behind, and the next Start must not take it for its own.
-        File.Delete(Port)
     End Sub
 End Module

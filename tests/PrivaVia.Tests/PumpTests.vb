@@ -104,7 +104,8 @@ Public Class PumpTests
 
     <Fact>
     Public Sub SaveAndOpenKeepMapAndTitle()
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "pumptest" & Process.GetCurrentProcess().Id)
+        Dim name = "pumptest" & Guid.NewGuid().ToString("N")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), name)
         Run(Sub()
                 Main.AccelPumpToolStripButton.PerformClick()
                 Edit(7, 9, "33")
@@ -112,7 +113,7 @@ Public Class PumpTests
                 FileDialog(path, "Save")
                 Click(Main.accelpumpmenuform, "Save As")
                 Assert.True(Main.accelpumpSaveFlag)
-                Assert.Equal("pumptest" & Process.GetCurrentProcess().Id & ".map - Accel pump map", Table.Text)
+                Assert.Equal(name & ".map - Accel pump map", Table.Text)
                 Click(Main.accelpumpmenuform, "New")
                 FileDialog(path & ".map", "Open")
                 Click(Main.accelpumpmenuform, "Open")
