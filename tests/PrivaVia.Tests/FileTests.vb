@@ -1,14 +1,6 @@
 Public Class FileTests
     Private Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "privavia-file-" & Guid.NewGuid().ToString("N"))).FullName
 
-    ''' <summary>Answers the next file dialog with name and presses button (Save or Open).</summary>
-    Private Shared Sub FileDialog(ByVal name As String, ByVal button As String)
-        OnModal(Sub(f)
-                    Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(Dir, name)
-                    Click(f, button)
-                End Sub)
-    End Sub
-
     <Fact>
     Public Sub SavedMapReopensFromRecentFiles()
         Dim file = Path.Combine(Dir, "a.map")
@@ -24,7 +16,7 @@ Public Class FileTests
                 Main.PropertyPToolStripMenuItem.PerformClick()
                 Assert.Equal("My title", Main.TitleToolStripStatusLabel.Text)
                 Assert.False(Main.adjtableSaveFlag)
-                FileDialog("a", "Save")
+                FileDialog(Path.Combine(Dir, "a"), "Save")
                 Main.SaveAsAToolStripMenuItem.PerformClick()
                 Assert.Equal(2048, New FileInfo(file).Length)
                 Assert.Equal(123, IO.File.ReadAllBytes(file)(1031))
@@ -56,7 +48,7 @@ Public Class FileTests
         Run(Sub()
                 Main.NewNToolStripMenuItem.PerformClick()
                 Assert.False(Main.SaveSToolStripMenuItem.Enabled)
-                FileDialog("b.map", "Save")
+                FileDialog(Path.Combine(Dir, "b.map"), "Save")
                 Main.SaveAsAToolStripMenuItem.PerformClick()
                 Assert.True(Main.SaveToolStripButton.Enabled)
                 Dim grid = Main.adjtableform.DataGridViewUserControl1
@@ -83,7 +75,7 @@ Public Class FileTests
         Run(Sub()
                 Main.NewNToolStripMenuItem.PerformClick()
                 For Each name In {"short.map", "zero.map"}
-                    FileDialog(name, "Open")
+                    FileDialog(Path.Combine(Dir, name), "Open")
                     Main.OpenToolStripButton.PerformClick()
                 Next
                 Assert.Equal({PrivaVia.My.Resources.mapfile_error, PrivaVia.My.Resources.mapfile_error}, Messages)
@@ -98,7 +90,7 @@ Public Class FileTests
                 Main.NewNToolStripMenuItem.PerformClick()
                 Main.adjtabledata(0, 0) = 7.5
                 Main.adjtable_refresh()
-                FileDialog("e.csv", "Save")
+                FileDialog(Path.Combine(Dir, "e.csv"), "Save")
                 Main.ExportCSVToolStripMenuItem.PerformClick()
                 Dim rows = IO.File.ReadAllLines(Path.Combine(Dir, "e.csv"))
                 Assert.Equal(21, rows.Length)

@@ -111,6 +111,14 @@ Public Module Ui
         Return done IsNot Nothing AndAlso done()
     End Function
 
+    ''' <summary>Answers the next file dialog (a Form under Mono) with path and presses button.</summary>
+    Public Sub FileDialog(ByVal path As String, ByVal button As String)
+        OnModal(Sub(f)
+                    Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                    Click(f, button)
+                End Sub)
+    End Sub
+
     ''' <summary>Connects the main window to the ENIGMA stand-in through the connect dialog.</summary>
     Public Sub Connect()
         OnModal(Sub(f)

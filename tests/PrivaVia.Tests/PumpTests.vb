@@ -13,13 +13,6 @@ Public Class PumpTests
         g.EndEdit()
     End Sub
 
-    Private Sub FileDialog(ByVal path As String, ByVal button As String)
-        OnModal(Sub(f)
-                    Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.StartsWith("Map")).Text = path
-                    Click(f, button)
-                End Sub)
-    End Sub
-
     <Fact>
     Public Sub ButtonOpensTableAndMenuAndClosesBoth()
         Run(Sub()
