@@ -43,11 +43,6 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        If adjtableform IsNot Nothing Then
-            adjtableSaveFlag = True
-            adjtable_close()
-            Application.DoEvents()
-        End If
         datatype = t
         DataTypeChange()
         adjtabledata = d
@@ -59,10 +54,7 @@ Partial Public Class Form1
         newdate = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
         filename = IO.Path.GetFileName(path)
         fullpathname = path
-        adjtable_open()
-        adjform_init()
-        adjgraph_open()
-        mapfile_labels()
+        adjtable_reopen()
         mruList.AddFile(path)
     End Sub
 

@@ -15,34 +15,32 @@ Partial Public Class Form1
     End Sub
 
     Private Sub NewNToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles NewNToolStripMenuItem.Click, NewToolStripButton.Click
-        If (adjtableform IsNot Nothing) And adjtableSaveFlag = False Then
-            If MessageBox.Show(My.Resources.nosaveopen_message, My.Resources.messagebox_warning, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then
-                Exit Sub
-            End If
-        End If
+        If Not mapfile_discard() Then Exit Sub
         ' The map-type handlers have already initialised the data for their new type.
         If InitFlag = False Then
             NewDataInitialize()
         End If
         InitFlag = False
 
+        filename = My.Resources.newmapname
+        fullpathname = ""
+        adjtable_reopen()
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the open table (its discard already confirmed) by one of adjtabledata, with the
+    ''' graph, the default layout and the status labels: the open sequence of Read.
+    ''' </summary>
+    Public Sub adjtable_reopen()
         If adjtableform IsNot Nothing Then
             adjtableSaveFlag = True
             adjtable_close()
             Application.DoEvents()
         End If
-
-        filename = My.Resources.newmapname
-        fullpathname = ""
-        FilenameToolStripStatusLabel.Text = filename
-        DateToolStripStatusLabel.Text = savedate
-        TitleToolStripStatusLabel.Text = title
-        CommentToolStripStatusLabel.Text = comment
         adjtable_open()
         adjform_init()
         adjgraph_open()
-        SaveSToolStripMenuItem.Enabled = False
-        SaveToolStripButton.Enabled = False
+        mapfile_labels()
     End Sub
 
     Public Sub adjtable_open()
