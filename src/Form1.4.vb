@@ -244,6 +244,7 @@ Ret1:
                     f4.ShowDialog()
                     f4.Dispose()
                     If ConnectToolStripMenuItem.Checked = False Then
+                        commBusy = False
                         Return False
                     End If
                 Else

@@ -27,11 +27,12 @@ Partial Public Class Form1
 
         ' Mid is 1-based, so this tests the fourth character from the end. For example, "run.csv"
         ' (7 chars) tests position 4 and becomes "run". Only three-letter extensions are stripped.
-        If (Mid(filename, filename.Length - 3, 1)) = "." Then
-            filename = Microsoft.VisualBasic.Left(filename, filename.Length - 4)
+        Dim csvname As String = filename
+        If (Mid(csvname, csvname.Length - 3, 1)) = "." Then
+            csvname = Microsoft.VisualBasic.Left(csvname, csvname.Length - 4)
         End If
 
-        frm.FileName = filename
+        frm.FileName = csvname
 
         dr = frm.ShowDialog()
 

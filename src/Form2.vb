@@ -45,7 +45,7 @@ Public Class Form2
             Dim column As New DataGridViewTextBoxColumn
             column.HeaderText = (1000 + i * 500).ToString()
             column.ValueType = GetType(String)
-            column.Width = 46
+            column.Width = 56
             column.SortMode = DataGridViewColumnSortMode.NotSortable
             grid.Columns.Add(column)
         Next

@@ -90,8 +90,14 @@ Public Class FileTests
                 Main.NewNToolStripMenuItem.PerformClick()
                 Main.adjtabledata(0, 0) = 7.5
                 Main.adjtable_refresh()
-                FileDialog(Path.Combine(Dir, "e.csv"), "Save")
-                Main.ExportCSVToolStripMenuItem.PerformClick()
+                FileDialog(Path.Combine(Dir, "fa.map"), "Save")
+                Main.SaveAsAToolStripMenuItem.PerformClick()
+                For Each name In {"f.csv", "e.csv"}
+                    FileDialog(Path.Combine(Dir, name), "Save")
+                    Main.ExportCSVToolStripMenuItem.PerformClick()
+                Next
+                Assert.Equal("fa.map", Main.filename)
+                Assert.True(IO.File.Exists(Path.Combine(Dir, "f.csv")))
                 Dim rows = IO.File.ReadAllLines(Path.Combine(Dir, "e.csv"))
                 Assert.Equal(21, rows.Length)
                 Assert.All(rows, Sub(r) Assert.Equal(32, r.Split(","c).Count(Function(v) v.Trim(vbTab, "{"c, "}"c) <> "")))

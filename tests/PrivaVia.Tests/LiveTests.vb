@@ -87,6 +87,17 @@ Public Class LiveTests
                 Assert.Single(Messages)
                 Assert.False(Main.ConnectToolStripMenuItem.Checked)
                 Assert.False(Main.commOK)
+                ' Retry, then Cancel in the connect dialog, leaves the line free for the next connection.
+                Linked("3000 512")
+                Assert.True(Pump(3000, Function() Main.commOK))
+                Reply("Retry")
+                Reply("Cancel")
+                Enigma.Stop()
+                Assert.True(Pump(5000, Function() Messages.Count = 2))
+                Pump(500)
+                Assert.False(Main.ConnectToolStripMenuItem.Checked)
+                Linked("4000 512")
+                Assert.True(Pump(3000, Function() Main.nowrpm = 4000))
             End Sub)
     End Sub
 End Class
