@@ -117,7 +117,7 @@ Partial Public Class Form1
                         tempdata = 65535
                     End If
                     If tempdata < 0 Then
-                        tempdata = 60
+                        tempdata = 0
                     End If
                 Else
                     tempdata = tempdata * 10
@@ -125,7 +125,7 @@ Partial Public Class Form1
                         tempdata = 65535
                     End If
                     If tempdata < 0 Then
-                        tempdata = 60
+                        tempdata = 0
                     End If
                 End If
 
@@ -203,9 +203,10 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Stores the UTF-8 bytes, cut to max, with each pair swapped: "ABC" becomes 42 41 00 43. Bytes
-    ''' past the string's length keep their old content.
+    ''' past the string's length are cleared to zero.
     ''' </summary>
     Public Sub StringToByte(ByVal startaddress As Integer, ByVal str As String, ByVal max As Integer)
+        Array.Clear(readTemp, startaddress, max)
         Dim sBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(str)
         Dim length As Integer = sBytes.Length
         If length > max Then
@@ -396,6 +397,9 @@ Partial Public Class Form1
                     Exit For
                 End If
             Next
+            If err = False Then
+                Exit For
+            End If
 
             For i = 0 To 31
                 Dim ldata As Byte = rDATA(i * 2 + 6)

@@ -137,6 +137,9 @@ Partial Public Class Form1
                     Exit For
                 End If
             Next
+            If rtn = False Then
+                Exit For
+            End If
 
             For i = 0 To 31
                 Dim H_Value, L_Value As Byte
@@ -190,7 +193,7 @@ Partial Public Class Form1
             Return False
         End If
 
-        If rDATA(0) = 69 Or rDATA(1) = 49 Then
+        If rDATA(0) = 69 And rDATA(1) = 49 Then
             '他ユーザがソケットを使用中なら即エラー扱い
             Return False
         End If
@@ -294,10 +297,10 @@ Partial Public Class Form1
             End If
 
 
-            For k = 0 To 7
+            For k = 0 To 15
                 H_Value = rDATA(k * 2 + 6)
                 L_Value = rDATA(k * 2 + 7)
-                ' Only the first eight echoed pairs are compared with readTemp.
+                ' All sixteen echoed pairs are compared with readTemp.
                 If ((((L_Value >= &H30 And L_Value <= &H39) Or (L_Value >= &H41 And L_Value <= &H46) Or (L_Value >= &H61 And L_Value <= &H66)) And ((H_Value >= &H30 And H_Value <= &H39) Or (H_Value >= &H41 And H_Value <= &H46) Or (H_Value >= &H61 And H_Value <= &H66))) AndAlso (readTemp(j + k) = Convert.ToInt32(Chr(H_Value) & Chr(L_Value), 16))) Then
                 Else
                     MessageBox.Show(My.Resources.comm_failure_char & vbLf & "Colum:" & k & vbLf & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)

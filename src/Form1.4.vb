@@ -111,7 +111,7 @@ Partial Public Class Form1
                 Exit Do
             End If
 
-            If rDATA(0) = &H45 Or rDATA(1) = &H31 Then
+            If rDATA(0) = &H45 And rDATA(1) = &H31 Then
                 MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' ソケットが使用中です。
                 bbflag = False
                 Exit Do
@@ -125,12 +125,12 @@ Partial Public Class Form1
                 Exit Do
             End If
 
-            For i = 0 To 7
+            For i = 0 To 15
                 Dim hc1 = CByte(rDATA(i * 2 + 6)) ' 1文字目
                 Dim hc2 = CByte(rDATA(i * 2 + 7)) ' 2文字目
                 ' Both characters must be hex digits before Convert.ToInt32 runs. AndAlso skips
                 ' the conversion otherwise, so a garbled echo is reported here instead of
-                ' throwing. Only the first eight bytes are compared, from reply offsets 6 to 21.
+                ' throwing. All sixteen bytes are compared, from reply offsets 6 to 37.
                 If ((hc2 >= 48 And hc2 <= 57) Or (hc2 >= 65 And hc2 <= 70) Or (hc2 >= 97 And hc2 <= 102)) And ((hc1 >= 48 And hc1 <= 57) Or (hc1 >= 65 And hc1 <= 70) Or (hc1 >= 97 And hc1 <= 102)) AndAlso readTemp(readpos * 16 + i) = (Convert.ToInt32(Chr(hc1) & Chr(hc2), 16)) Then
                 Else
                     MessageBox.Show(My.Resources.comm_failure_char & Chr(10) & "Colum:" & CStr(i) & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容（文字）が異常です。
@@ -514,9 +514,9 @@ Ret1:
 
                     nowfueladd = Convert.ToInt32(status_split(8), 16)
                     If nowfueladd < 0 Then nowfueladd = 0
-                    ' Readings above 32768 are taken as signed 16-bit, so &HFFFF becomes -1. 32768
-                    ' itself stays positive.
-                    If nowfueladd > 32768 Then nowfueladd = nowfueladd - 65536
+                    ' Readings from 32768 up are taken as signed 16-bit, so &HFFFF becomes -1 and
+                    ' 32768 becomes -32768.
+                    If nowfueladd >= 32768 Then nowfueladd = nowfueladd - 65536
 
                     nowfuelfull = Convert.ToInt32(status_split(9), 16)
                     If nowfuelfull < 0 Then nowfuelfull = 0

@@ -130,7 +130,7 @@ Public Module Ui
     End Sub
 End Module
 
-''' <summary>Runs the ENIGMA stand-in behind socat on a pty, as stubs/start does.</summary>
+''' <summary>Runs the ENIGMA stand-in (or a test peer script beside this file) behind socat on a pty, as stubs/start does.</summary>
 Public Module Enigma
     Public ReadOnly Port As String = "/tmp/ttyENIGMA-test" & Process.GetCurrentProcess().Id
     Private socat As Process
@@ -140,7 +140,7 @@ Public Module Enigma
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If socat IsNot Nothing AndAlso Not socat.HasExited Then socat.Kill()
     End Sub
 
-    Public Sub Start(Optional ByVal args As String = "3000 512")
+    Public Sub Start(Optional ByVal args As String = "3000 512", Optional ByVal peer As String = Nothing)
         [Stop]()
         ' A killed socat leaves its link behind, and Start must not take it for the new one.
         File.Delete(Port)
@@ -149,7 +149,8 @@ Public Module Enigma
             root = Path.GetDirectoryName(root.TrimEnd("/"c))
         Loop
         Dim exe = Path.Combine(root, "stubs/EnigmaStub/bin/Debug/net48/EnigmaStub.exe")
-        socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & ",ignoreeof EXEC:""mono " & exe & " " & args & """") With {.UseShellExecute = False})
+        Dim command = If(peer Is Nothing, "mono " & exe & " " & args, "bash " & Path.Combine(root, "tests/PrivaVia.Tests", peer))
+        socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & ",ignoreeof EXEC:""" & command & """") With {.UseShellExecute = False})
         Pump(5000, Function() File.Exists(Port))
     End Sub
 

@@ -25,8 +25,9 @@ Public Class LinkTests
     End Sub
 
     ' New map filled with a pattern (negatives too), written to a fresh ENIGMA stand-in.
-    Private Sub WriteMap()
+    Private Sub WriteMap(Optional ByVal title As String = "")
         Main.NewNToolStripMenuItem.PerformClick()
+        Main.title = title
         For i = 0 To 28
             For r = 0 To 20
                 Main.adjtabledata(i, r) = (i - r) * 2.5
@@ -101,18 +102,42 @@ Public Class LinkTests
     <Fact>
     Public Sub ReadBringsBackTheWrittenMap()
         Linked(Sub()
-                WriteMap()
+                WriteMap("A long title")
+                ' A shorter title written over it leaves nothing of the longer one.
+                Main.title = "ab"
+                Main.WriteToolStripMenuItem.PerformClick()
                 Main.NewNToolStripMenuItem.PerformClick()
                 Dim old = Main.adjtableform
                 Main.adjtableSaveFlag = True
                 Main.ReadToolStripMenuItem.PerformClick()
                 Assert.NotSame(old, Main.adjtableform)
+                Assert.Equal("ab", Main.title)
                 For i = 0 To 28
                     For r = 0 To 20
                         Assert.Equal(CSng((i - r) * 2.5), Main.adjtabledata(i, r))
                         Assert.Equal(CDec((i - r) * 2.5), CDec(Main.adjtableform.DataGridViewUserControl1.Item(i, r).Value))
                     Next
                 Next
+            End Sub)
+    End Sub
+
+    ' A status word and a block address starting with 1 are good replies; an echo wrong in bytes 8 to 15 is not.
+    <Fact>
+    Public Sub RepliesAreCheckedWhole()
+        Run(Sub()
+                Try
+                    Enigma.Start(peer:="faulty-enigma.sh")
+                    Connect()
+                    Assert.True(Pump(3000, Function() Main.nowrpm = 4000))
+                    Assert.False(Main.writeword("Map", 0))
+                    Assert.StartsWith(PrivaVia.My.Resources.comm_failure_char & vbLf & "Colum:8" & vbLf, Messages.Single())
+                    Main.Disconnect()
+                    Enigma.Start()
+                    Connect()
+                    Assert.True(Main.writeword("Map", &H1000), String.Join(vbLf, Messages))
+                Finally
+                    Enigma.Stop()
+                End Try
             End Sub)
     End Sub
 

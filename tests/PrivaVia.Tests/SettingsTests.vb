@@ -71,6 +71,22 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub FailedWriteFreesTheLine()
+        Run(Sub()
+                Start()
+                Open(Of PrivaVia.Form8)(Main.RevLimitToolStripMenuItem,
+                    Sub(f)
+                        Enigma.Stop()
+                        Click(f, "OK")
+                        Click(f, "Cancel")
+                    End Sub)
+                Assert.Equal(PrivaVia.My.Resources.comm_err, Messages.Single())
+                Assert.False(Main.commUse)
+                Assert.False(Application.OpenForms.OfType(Of PrivaVia.ProgDialog).Any(Function(p) p.Visible))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TpsTakesTheLiveValueIntoClosedAndFull()
         Run(Sub()
                 Start("3000 300")
