@@ -92,7 +92,6 @@ Partial Public Class Form1
     ''' Codes the header fields into readTemp(1536..2047) as Write does, the rest of it cleared.
     ''' </summary>
     Public Sub mapimage_header(ByVal version As String, ByVal model As String, ByVal savedate As String, ByVal type As Integer, ByVal title As String, ByVal comment As String)
-        Array.Clear(readTemp, 1536, 512)
         StringToByte(1536, version & "", 32)
         StringToByte(1568, model & "", 32)
         StringToByte(1600, savedate, 32)
