@@ -296,7 +296,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Function readdata(ByVal formtitle As String, ByVal bank As Integer)
         Dim i, j As Integer
-        Dim err As Boolean = True
+        Dim rtn As Boolean = True
         commUse = True
         Application.UseWaitCursor = True
         ProgDialog.Label2.Text = formtitle & My.Resources.title_data_ing
@@ -313,7 +313,7 @@ Partial Public Class Form1
             ProgDialog.Label1.Text = Int(j * COMM_TIMEOUT / 2047) & "%"
             If ProgDialog.DialogResult = Windows.Forms.DialogResult.Abort Then
                 MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                err = False
+                rtn = False
                 Exit For
             End If
             ' Wait up to 100 one-millisecond sleeps for another exchange to clear before sending.
@@ -324,7 +324,7 @@ Partial Public Class Form1
             End While
             If commBusy = True Then
                 MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
@@ -333,20 +333,20 @@ Partial Public Class Form1
             wDATA = "r" & socketNo.ToString("D2") & ":" & Strings.Right("000" & Hex(j + &H2000 + &H800 * bank), 4)
             dLen = Len(wDATA)
             If write_read_comm(70) = False Then
-                err = False
+                rtn = False
                 Exit For
             End If
 
             If bRet = False Or rLen <> 70 Then
                 ' Code page 932 is used only to show the raw reply in the message.
                 MessageBox.Show(My.Resources.comm_failure_length & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
             If (rDATA(0) = 69) Or (rDATA(1) = 49) Then
                 MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
@@ -354,7 +354,7 @@ Partial Public Class Form1
             ' 70 bytes in all.
             If (rDATA(0) <> 82) Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Strings.Right("000" & Hex(j + &H2000 + &H800 * bank), 4)) Or (rDATA(5) <> 58) Then
                 MessageBox.Show(My.Resources.comm_failure_format & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
@@ -367,25 +367,25 @@ Partial Public Class Form1
             wDATA = "r" & socketNo.ToString("D2") & ":" & Strings.Right("000" & Hex(j + &H2000 + &H800 * bank), 4)
             dLen = Len(wDATA)
             If write_read_comm(70) = False Then
-                err = False
+                rtn = False
                 Exit For
             End If
 
             If bRet = False Or rLen <> 70 Then
                 MessageBox.Show(My.Resources.comm_failure_length & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
             If (rDATA(0) = 69) Or (rDATA(1) = 49) Then
                 MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
             If (rDATA(0) <> 82) Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Strings.Right("000" & Hex(j + &H2000 + &H800 * bank), 4)) Or (rDATA(5) <> 58) Then
                 MessageBox.Show(My.Resources.comm_failure_format & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                err = False
+                rtn = False
                 Exit For
             End If
 
@@ -393,31 +393,31 @@ Partial Public Class Form1
             For i = 0 To 69
                 If rDATA_check(i) <> rDATA(i) Then
                     MessageBox.Show(My.Resources.comm_failure_check & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    err = False
+                    rtn = False
                     Exit For
                 End If
             Next
-            If err = False Then
+            If rtn = False Then
                 Exit For
             End If
 
             For i = 0 To 31
-                Dim ldata As Byte = rDATA(i * 2 + 6)
-                Dim hdata As Byte = rDATA(i * 2 + 7)
+                Dim H_Value As Byte = rDATA(i * 2 + 6)
+                Dim L_Value As Byte = rDATA(i * 2 + 7)
                 ' The character at the even offset is the high digit: "3" then "A" gives 0x3A.
-                If (((hdata >= 48) And (hdata <= 57)) Or ((hdata >= 65) And (hdata <= 70)) Or ((hdata >= 97) And (hdata <= 102))) And (((ldata >= 48) And (ldata <= 57)) Or ((ldata >= 65) And (ldata <= 70)) Or ((ldata >= 97) And (ldata <= 102))) Then
+                If (((L_Value >= 48) And (L_Value <= 57)) Or ((L_Value >= 65) And (L_Value <= 70)) Or ((L_Value >= 97) And (L_Value <= 102))) And (((H_Value >= 48) And (H_Value <= 57)) Or ((H_Value >= 65) And (H_Value <= 70)) Or ((H_Value >= 97) And (H_Value <= 102))) Then
                     ' Chunk bytes land at j + i, so readTemp mirrors the bank offset for offset.
-                    readTemp(j + i) = Convert.ToInt32(Chr(ldata) & Chr(hdata), 16)
+                    readTemp(j + i) = Convert.ToInt32(Chr(H_Value) & Chr(L_Value), 16)
                 Else
                     MessageBox.Show(My.Resources.comm_failure_char & vbLf & "Colum:" & i & vbLf & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & vbLf, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    err = False
+                    rtn = False
                     Exit For
                 End If
-                If err = False Then
+                If rtn = False Then
                     Exit For
                 End If
             Next
-            If err = False Then
+            If rtn = False Then
                 Exit For
             End If
 
@@ -429,7 +429,7 @@ Partial Public Class Form1
         commUse = False
         ' True means every chunk was read twice and matched. False means an abort, a timeout or a
         ' bad reply.
-        Return err
+        Return rtn
     End Function
 
 End Class
