@@ -309,8 +309,7 @@ Partial Public Class Form1
         ' 0–2047 of the bank.
         For j = 0 To 2047
             ProgDialog.ProgressBar1.Value = j
-            ' COMM_TIMEOUT's 100 doubles as the percent scale here: j = 1024 shows 50%.
-            ProgDialog.Label1.Text = Int(j * COMM_TIMEOUT / 2047) & "%"
+            ProgDialog.Label1.Text = Int(j * 100 / 2047) & "%"
             If ProgDialog.DialogResult = Windows.Forms.DialogResult.Abort Then
                 MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 rtn = False
