@@ -68,7 +68,6 @@ Partial Public Class Form1
         version = ByteToString(1536, 32).Trim(vbNullChar)
         model = ByteToString(1568, 32).Trim(vbNullChar)
         savedate = ByteToString(1600, 32).Trim(vbNullChar)
-        Dim datatype_string As String = ByteToString(1632, 32).Trim(vbNullChar)
         title = ByteToString(1664, 128).Trim(vbNullChar)
         comment = ByteToString(1792, 256).Trim(vbNullChar)
         newdate = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
@@ -173,7 +172,7 @@ Partial Public Class Form1
                 decdata = adjtableform.DataGridViewUserControl1.Item(i, 20 - j).Value
                 ' The grid value is compared with the decoded readback, so a value that does not
                 ' survive the ×2 or ×10 rounding fails here.
-                If Convert.ToSingle(decdata) <> readvalue Then
+                If decdata <> readvalue Then
                     MessageBox.Show(My.Resources.data_verify_error & vbLf & "Map Th=" & (j * 5) & "% Rpm=" & (i * 500 + 1000) & " Data=" & decdata & " Read=" & readvalue, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
