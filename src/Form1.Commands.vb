@@ -10,8 +10,8 @@ Partial Public Class Form1
     ''' then sends "w". Returns True only when every step succeeds.
     ''' </summary>
     Function writeword(ByVal formtitle As String, ByVal offset As Integer)
-        Dim readpos As Integer, i As Integer, j As Integer, bbflag As Boolean
-        bbflag = True
+        Dim block As Integer, i As Integer, j As Integer, rtn As Boolean
+        rtn = True
         Application.UseWaitCursor = True
 
         ProgDialog.Label2.Text = formtitle & My.Resources.title_data_ing
@@ -35,12 +35,12 @@ Partial Public Class Form1
 
         If commBusy Then
             MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 通信エラー
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
         If ProgDialog.DialogResult = DialogResult.Abort Then '中止ボタンを押したら
             MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
         ' The address is offset + &H2000 padded to four hex digits, e.g. offset &H0100 gives
@@ -48,27 +48,27 @@ Partial Public Class Form1
         Me.wDATA = "i" & socketNo.ToString("D2") & ":" & Microsoft.VisualBasic.Right("000" & Hex(offset + &H2000), 4) & ":"
         dLen = Len(wDATA)
         If write_read_comm(6) = False Then
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
         If bRet = False Or rLen <> 6 Then
             MessageBox.Show(My.Resources.comm_failure_length & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの長さが異常です。
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
         If rDATA(0) = &H45 Or rDATA(1) = &H31 Then
             MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' ソケットが使用中です。
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
         ' The reply must start with "I" (&H49) and echo the same four address characters that were
         ' sent.
         If rDATA(0) <> &H49 Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Microsoft.VisualBasic.Right("000" & Hex(offset + &H2000), 4)) Then
             MessageBox.Show(My.Resources.comm_failure_format & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容が異常です。
-            bbflag = False : GoTo Ret1
+            rtn = False : GoTo Ret1
         End If
 
-        readpos = 0
+        block = 0
         Do
             j = 0
             While commBusy And (j < COMM_TIMEOUT)
@@ -78,78 +78,78 @@ Partial Public Class Form1
 
             If commBusy Then
                 MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 通信エラー
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
-            ' The bar runs 0 to 2, one step per block, so readpos 0 and 1 show 0% and 50%.
-            ProgDialog.ProgressBar1.Value = readpos
-            ProgDialog.Label1.Text = CStr(readpos * 50) & "%"
+            ' The bar runs 0 to 2, one step per block, so block 0 and 1 show 0% and 50%.
+            ProgDialog.ProgressBar1.Value = block
+            ProgDialog.Label1.Text = block * 50 & "%"
 
             If ProgDialog.DialogResult = DialogResult.Abort Then '中止ボタンを押したら
                 MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
             ' Each "b" command carries 16 bytes from readTemp, two hex digits per byte: 9 header
             ' characters plus 32 data characters. Block 0 sends readTemp(0 To 15) and block 1
             ' sends readTemp(16 To 31).
-            Me.wDATA = "b" & socketNo.ToString("D2") & ":" & Microsoft.VisualBasic.Right("000" & Hex(readpos * 16 + offset), 4) & ":"
+            Me.wDATA = "b" & socketNo.ToString("D2") & ":" & Microsoft.VisualBasic.Right("000" & Hex(block * 16 + offset), 4) & ":"
             For j = 0 To 15
-                Me.wDATA = Me.wDATA & Microsoft.VisualBasic.Right("0" & Hex(readTemp(readpos * 16 + j)), 2)
+                Me.wDATA = Me.wDATA & Microsoft.VisualBasic.Right("0" & Hex(readTemp(block * 16 + j)), 2)
             Next
             dLen = Len(wDATA)
             If write_read_comm(70) = False Then
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
             If bRet = False Or rLen <> 70 Then
                 MessageBox.Show(My.Resources.comm_failure_length & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの長さが異常です。
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
             If rDATA(0) = &H45 And rDATA(1) = &H31 Then
                 MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' ソケットが使用中です。
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
             ' The block reply echoes the block address without the &H2000 that the "i" command
             ' adds. For offset &H0100 it expects "0100" for block 0 and "0110" for block 1.
-            If rDATA(0) <> &H42 Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Microsoft.VisualBasic.Right("000" & Hex(readpos * 16 + offset), 4)) Or rDATA(5) <> &H3A Then
+            If rDATA(0) <> &H42 Or (Chr(rDATA(1)) & Chr(rDATA(2)) & Chr(rDATA(3)) & Chr(rDATA(4)) <> Microsoft.VisualBasic.Right("000" & Hex(block * 16 + offset), 4)) Or rDATA(5) <> &H3A Then
                 MessageBox.Show(My.Resources.comm_failure_format & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容が異常です。
-                bbflag = False
+                rtn = False
                 Exit Do
             End If
 
             For i = 0 To 15
-                Dim hc1 = CByte(rDATA(i * 2 + 6)) ' 1文字目
-                Dim hc2 = CByte(rDATA(i * 2 + 7)) ' 2文字目
+                Dim hc1 = rDATA(i * 2 + 6) ' 1文字目
+                Dim hc2 = rDATA(i * 2 + 7) ' 2文字目
                 ' Both characters must be hex digits before Convert.ToInt32 runs. AndAlso skips
                 ' the conversion otherwise, so a garbled echo is reported here instead of
                 ' throwing. All sixteen bytes are compared, from reply offsets 6 to 37.
-                If ((hc2 >= 48 And hc2 <= 57) Or (hc2 >= 65 And hc2 <= 70) Or (hc2 >= 97 And hc2 <= 102)) And ((hc1 >= 48 And hc1 <= 57) Or (hc1 >= 65 And hc1 <= 70) Or (hc1 >= 97 And hc1 <= 102)) AndAlso readTemp(readpos * 16 + i) = (Convert.ToInt32(Chr(hc1) & Chr(hc2), 16)) Then
+                If ((hc2 >= 48 And hc2 <= 57) Or (hc2 >= 65 And hc2 <= 70) Or (hc2 >= 97 And hc2 <= 102)) And ((hc1 >= 48 And hc1 <= 57) Or (hc1 >= 65 And hc1 <= 70) Or (hc1 >= 97 And hc1 <= 102)) AndAlso readTemp(block * 16 + i) = (Convert.ToInt32(Chr(hc1) & Chr(hc2), 16)) Then
                 Else
-                    MessageBox.Show(My.Resources.comm_failure_char & Chr(10) & "Colum:" & CStr(i) & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容（文字）が異常です。
-                    bbflag = False
+                    MessageBox.Show(My.Resources.comm_failure_char & Chr(10) & "Colum:" & i & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容（文字）が異常です。
+                    rtn = False
                     Exit For
                 End If
             Next
-            If bbflag = False Then
+            If rtn = False Then
                 Exit Do
             End If
 
-            readpos = readpos + 1
+            block = block + 1
 
-        Loop While readpos <= 1
+        Loop While block <= 1
 
         ProgDialog.ProgressBar1.Value = 2
         ProgDialog.Label1.Text = "100%"
 
-        If bbflag = True Then
+        If rtn = True Then
             j = 0
             While commBusy And (j < COMM_TIMEOUT)
                 j = j + 1
@@ -158,34 +158,34 @@ Partial Public Class Form1
 
             If commBusy Then
                 MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 通信エラー
-                bbflag = False
+                rtn = False
                 GoTo Ret1
             End If
 
             ' The "w" command is sent only after both blocks echoed correctly; any earlier failure
-            ' leaves bbflag False and skips it.
+            ' leaves rtn False and skips it.
             Me.wDATA = "w" & socketNo.ToString("D2") & ":" & Microsoft.VisualBasic.Right("000" & Hex(offset + &H2000), 4)
             dLen = Len(wDATA)
             If write_read_comm(2) = False Then
-                bbflag = False
+                rtn = False
                 GoTo Ret1
             End If
 
             If bRet = False Or rLen <> 2 Then
                 MessageBox.Show(My.Resources.comm_failure_length & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの長さが異常です。
-                bbflag = False
+                rtn = False
                 GoTo Ret1
             End If
 
             If rDATA(0) = &H45 Or rDATA(1) = &H31 Then
                 MessageBox.Show(My.Resources.comm_socket_used, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' ソケットが使用中です。
-                bbflag = False
+                rtn = False
                 GoTo Ret1
             End If
 
             If rDATA(0) <> &H57 Then
                 MessageBox.Show(My.Resources.comm_failure_format & Chr(10) & "DATA:" & Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error) ' 受信データの内容が異常です。
-                bbflag = False
+                rtn = False
                 GoTo Ret1
             End If
 
@@ -195,7 +195,7 @@ Ret1:
         ProgDialog.Close()
         commUse = False
         System.Windows.Forms.Application.UseWaitCursor = False
-        Return bbflag
+        Return rtn
     End Function
 
     ''' <summary>
