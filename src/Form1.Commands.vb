@@ -237,9 +237,7 @@ Ret1:
 
             If rLen = 0 Then
                 Disconnect()
-                Dim message1 As DialogResult
-                message1 = MessageBox.Show(My.Resources.comm_err, My.Resources.messagebox_error, MessageBoxButtons.RetryCancel)
-                If message1 = DialogResult.Retry Then
+                If MessageBox.Show(My.Resources.comm_err, My.Resources.messagebox_error, MessageBoxButtons.RetryCancel) = DialogResult.Retry Then
                     Dim f4 = New Form4
                     f4.ShowDialog()
                     f4.Dispose()
