@@ -18,7 +18,6 @@ Partial Public Class Form1
     Private Sub ExportCSVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportCSVToolStripMenuItem.Click
 
         Dim frm As New SaveFileDialog
-        Dim dr As DialogResult
 
         frm.Title = My.Resources.savefileform_title
         frm.Filter = "CSV data file(*.csv)|*.csv"
@@ -34,9 +33,7 @@ Partial Public Class Form1
 
         frm.FileName = csvname
 
-        dr = frm.ShowDialog()
-
-        If dr = vbCancel Then
+        If frm.ShowDialog() = vbCancel Then
             'ダイアログ表示後、「キャンセル」ボタンが押された時の処理
             Exit Sub
         End If
@@ -48,10 +45,8 @@ Partial Public Class Form1
 
         'ダイアログ表示後、「OK」ボタンが押された時の処理
 
-        Dim v, X, ktmp, l As Integer
+        Dim v, ktmp, l As Integer
         Dim li As String
-
-        X = 0
 
         v = FreeFile()
 
