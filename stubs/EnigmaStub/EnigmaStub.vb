@@ -4,7 +4,7 @@ Module EnigmaStub
     Dim Lens As New Collections.Generic.Dictionary(Of Char, Integer) From {{"s"c, 3}, {"r"c, 8}, {"i"c, 9}, {"b"c, 41}, {"w"c, 8}}
     Dim Rpm As Integer = 3000, Raw As Integer = 512, Rate As Integer = -1
 
-    Function W(a As Integer) As Integer
+    Function Word(a As Integer) As Integer
         Return Mem(a And &HFFFF) * 256 + Mem((a + 1) And &HFFFF)
     End Function
 
@@ -13,11 +13,11 @@ Module EnigmaStub
     End Function
 
     Function Status() As String
-        Dim closed = W(&H2020), full = W(&H2022), thr As Integer
+        Dim closed = Word(&H2020), full = Word(&H2022), thr As Integer
         If full > closed Then thr = Clamp((Raw - closed) * 1000 \ (full - closed), 0, 1000) Else thr = Clamp(CInt(Raw / 1.023), 0, 1000)
         Dim i = Clamp(CInt((Rpm - 1000) / 500), 0, 28), j = Clamp(CInt(thr / 50), 0, 20)
         Dim c = (j * 32 + i) * 2
-        Dim f() As Integer = {0, Rpm, thr, Raw, 0, &H320, If(Rate < 0, thr, Rate), W(&H2000), W(&H2800 + c), W(&H3000 + c), W(&H3800 + c), W(&H3000 + c), W(&H3800 + c), W(&H4000 + c)}
+        Dim f() As Integer = {0, Rpm, thr, Raw, 0, &H320, If(Rate < 0, thr, Rate), Word(&H2000), Word(&H2800 + c), Word(&H3000 + c), Word(&H3800 + c), Word(&H3000 + c), Word(&H3800 + c), Word(&H4000 + c)}
         Dim s = "S" & (f(0) And &HFFFF).ToString("X4") & ":"
         For k = 1 To 13
             s &= (f(k) And &HFFFF).ToString("X4") & If(k < 13, ",", vbLf)
